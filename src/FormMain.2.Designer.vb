@@ -1,0 +1,52 @@
+Partial Class FormMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents GroupBox1 As GroupBox
+    Friend WithEvents Label2 As Label
+    Friend WithEvents Label1 As Label
+    Friend WithEvents ComboBoxInputDevice As ComboBox
+    Friend WithEvents ComboBoxOutputDevice As ComboBox
+    Friend WithEvents GroupBox2 As GroupBox
+    Friend WithEvents ButtonKey As Button
+    Friend WithEvents Label4 As Label
+    Friend WithEvents Label3 As Label
+    Friend WithEvents NumericUpDownKeyFrequency As NumericUpDown
+    Friend WithEvents ComboBoxKeyToneType As ComboBox
+    Friend WithEvents RadioButtonKeyOff As RadioButton
+    Friend WithEvents RadioButtonKeyOn As RadioButton
+    Friend WithEvents SerialPortKey As IO.Ports.SerialPort
+    Friend WithEvents GroupBox3 As GroupBox
+    Friend WithEvents ComboBoxKeyComPort As ComboBox
+    Friend WithEvents RadioButtonComCts As RadioButton
+    Friend WithEvents TimerKeyingComPort As Timer
+    Friend WithEvents CheckBoxCrossSoundDevice As CheckBox
+    Friend WithEvents ComboBoxOutputDeviceJumper As ComboBox
+    Friend WithEvents Label5 As Label
+    Friend WithEvents Label6 As Label
+    Friend WithEvents TrackBarToneGain As TrackBar
+    Friend WithEvents Label7 As Label
+    Friend WithEvents RadioButtonComDsr As RadioButton
+    Friend WithEvents GroupBox4 As GroupBox
+    Friend WithEvents RadioButtonKeyingSerial As RadioButton
+    Friend WithEvents RadioButtonKeyingButton As RadioButton
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents EndXToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents HelpHToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents OnlineManualMToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Ton2OscillatorToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents TimerFileSaved As Timer
+    Friend WithEvents GroupBox5 As GroupBox
+    Friend WithEvents ButtonSoundRecord As Button
+    Friend WithEvents ButtonSoundPlay As Button
+    Friend WithEvents ButtonSoundStop As Button
+    Friend WithEvents TimerSoundPlayBack As Timer
+    Friend WithEvents GroupBox6 As GroupBox
+    Friend WithEvents TextBoxToneSet3 As TextBox
+    Friend WithEvents TextBoxToneSet2 As TextBox
+    Friend WithEvents TextBoxToneSet1 As TextBox
+    Friend WithEvents RadioButtonToneSet3 As RadioButton
+    Friend WithEvents RadioButtonToneSet2 As RadioButton
+    Friend WithEvents RadioButtonToneSet1 As RadioButton
+    Friend WithEvents RadioButtonToneSetMain As RadioButton
+    Friend WithEvents GroupBox7 As GroupBox
+End Class
