@@ -4,8 +4,6 @@ Imports NAudio.Wave.SampleProviders
 Partial Public Class FormMain
     Inherits System.Windows.Forms.Form
 
-    Public Const ONLINE_MANUAL_URL As String = "http://www.vendor.example/manual/ton2oscillator/1200/ton2oscillator.html"
-
     Private Sub RadioButtonKeyOn_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonKeyOn.CheckedChanged
         If RadioButtonKeyOn.Checked = True Then
             If RadioButtonKeyingSerial.Checked = True Then

@@ -147,7 +147,7 @@ Partial Public Class FormMain
     ''' would raise events that no handler receives.
     ''' </summary>
     Private WithEvents waveIn As WaveInEvent
-    Private WithEvents waveOut As WaveOutEvent
+    Private WithEvents waveOutDevice As WaveOutEvent
 
     ''' <summary>
     ''' The tone and the monitor each have their own generator. A single provider read by two
