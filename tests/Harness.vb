@@ -72,9 +72,28 @@ Public Module Harness
         target.GetType().GetMethod(method, BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
     End Sub
 
-    ''' <summary>What the shell opener stand-in was asked to open (stubs/xdg-open).</summary>
+    ''' <summary>What the shell opener stand-in was asked to open (stubs/shell/xdg-open).</summary>
     Public Function ShellOpened() As String
         Dim log = Environment.GetEnvironmentVariable("XDG_OPEN_LOG")
         Return If(File.Exists(log), File.ReadAllText(log), "")
     End Function
 End Module
+
+''' <summary>Each test starts with no settings.ini and nothing played.</summary>
+Public MustInherit Class ProgramTest
+
+    <SetUp>
+    Public Sub StartClean()
+        File.Delete(SettingsPath)
+        For Each sound In Directory.GetFiles(Environment.GetEnvironmentVariable("WINMM_OUT_DIR"), "waveout*.wav")
+            File.Delete(sound)
+        Next
+    End Sub
+
+    ''' <summary>Holds the Key button down with the mouse for a while.</summary>
+    Protected Shared Sub KeyWithMouse(form As FormMain, milliseconds As Integer)
+        Raise(form.ButtonKey, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+        Pause(milliseconds)
+        Raise(form.ButtonKey, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
+    End Sub
+End Class

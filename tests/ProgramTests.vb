@@ -1,10 +1,6 @@
 ''' <summary>Start, saved options, closing and the Help menu.</summary>
 Public Class ProgramTests
-
-    <SetUp>
-    Public Sub NoSettings()
-        File.Delete(SettingsPath)
-    End Sub
+    Inherits ProgramTest
 
     <Test>
     Public Sub StartMakesSettingsAndListsTheDevices()

@@ -60,32 +60,31 @@ typedef struct {
     pthread_cond_t cv;
 } Device;
 
-/* Sets a Mono event handle: System.Threading.NativeEventCalls.SetEvent_internal(IntPtr). */
+/* Sets a Mono event handle: System.Threading.NativeEventCalls.SetEvent_internal(IntPtr). The
+ * thread is attached only for the call, so that a device left open never holds the runtime at exit. */
 static void signal_event(void *handle)
 {
     static void *(*invoke)(void *, void *, void **, void **);
     static void *(*attach)(void *);
     static void (*detach)(void *);
-    static void *domain, *method;
-    if (!method) {
-        void *(*root)(void) = dlsym(RTLD_DEFAULT, "mono_get_root_domain");
-        void *(*corlib)(void) = dlsym(RTLD_DEFAULT, "mono_get_corlib");
-        void *(*cls)(void *, const char *, const char *) = dlsym(RTLD_DEFAULT, "mono_class_from_name");
-        void *(*find)(void *, const char *, int) = dlsym(RTLD_DEFAULT, "mono_class_get_method_from_name");
-        invoke = dlsym(RTLD_DEFAULT, "mono_runtime_invoke");
+    static void *(*root)(void), *method;
+    void *(*corlib)(void) = dlsym(RTLD_DEFAULT, "mono_get_corlib");
+    void *(*cls)(void *, const char *, const char *) = dlsym(RTLD_DEFAULT, "mono_class_from_name");
+    void *(*find)(void *, const char *, int) = dlsym(RTLD_DEFAULT, "mono_class_get_method_from_name");
+    if (!invoke) {
+        root = dlsym(RTLD_DEFAULT, "mono_get_root_domain");
         attach = dlsym(RTLD_DEFAULT, "mono_thread_attach");
         detach = dlsym(RTLD_DEFAULT, "mono_thread_detach");
-        if (!root || !corlib || !cls || !find || !invoke || !attach || !detach)
-            return;
-        domain = root();
-        method = find(cls(corlib(), "System.Threading", "NativeEventCalls"), "SetEvent_internal", 1);
-        if (!method)
-            return;
+        invoke = dlsym(RTLD_DEFAULT, "mono_runtime_invoke");
     }
-    /* Attached only for the call, so that a device left open never holds the runtime at exit. */
-    void *thread = attach(domain);
+    if (!root || !attach || !detach || !invoke || !corlib || !cls || !find)
+        return;
+    void *thread = attach(root());
+    if (!method)
+        method = find(cls(corlib(), "System.Threading", "NativeEventCalls"), "SetEvent_internal", 1);
     void *args[1] = { &handle };
-    invoke(method, NULL, args, NULL);
+    if (method)
+        invoke(method, NULL, args, NULL);
     detach(thread);
 }
 
@@ -238,8 +237,11 @@ static int open_device(Device **out, uintptr_t id, const WAVEFORMATEX *fmt, void
     else
         d->fmt.cbSize = 0;
     d->event = event;
+    pthread_condattr_t clock;
+    pthread_condattr_init(&clock);
+    pthread_condattr_setclock(&clock, CLOCK_MONOTONIC);
     pthread_mutex_init(&d->mu, NULL);
-    pthread_cond_init(&d->cv, NULL);
+    pthread_cond_init(&d->cv, &clock);
     if (input)
         open_wav_in(d);
     else
