@@ -29,6 +29,8 @@ Partial Public Class FormMain
                             ' again on Key Off. If Open fails, the catch swallows the error and
                             ' the combo box stays enabled.
                             ComboBoxKeyComPort.Enabled = False
+                            ' The timer reads the CTS or DSR line and keys the tone until Key Off.
+                            TimerKeyingComPort.Enabled = True
                         Catch
                         End Try
                     End If
@@ -132,6 +134,7 @@ Partial Public Class FormMain
     ''' </summary>
     Private Sub RadioButtonKeyOff_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonKeyOff.CheckedChanged
         If _isRecording = True And RadioButtonKeyOff.Checked = True And ButtonKey.Enabled = True Then
+            TimerKeyingComPort.Enabled = False
             If SerialPortKey.IsOpen = True Then
                 Try
                     SerialPortKey.Close()
@@ -420,6 +423,36 @@ Partial Public Class FormMain
             ComboBoxOutputDeviceJumper.Enabled = True
             CheckBoxSoundLoopback.Checked = True
         End If
+    End Sub
+
+    Private Sub CheckBoxKeyComPort2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxKeyComPort2.CheckedChanged
+        RadioButtonKeyOff.Checked = True
+        If CheckBoxKeyComPort2.Checked = False Then
+            ComboBoxKeyComPort2.Enabled = False
+        ElseIf CheckBoxKeyComPort2.Checked = True Then
+            ComboBoxKeyComPort2.Enabled = True
+        End If
+    End Sub
+
+    Private Sub TimerCheckBoxKeyComPort2_Tick(sender As Object, e As EventArgs) Handles TimerCheckBoxKeyComPort2.Tick
+        ' Started by PlLoadOptions for a saved ENABLE_COM_PORT2=1; it checks the box once.
+        TimerCheckBoxKeyComPort2.Enabled = False
+        CheckBoxKeyComPort2.Checked = True
+    End Sub
+
+    Private Sub ComboBoxKeyComPort_Click(sender As Object, e As EventArgs) Handles ComboBoxKeyComPort.Click
+        ' The port names are read again, as at load, and the chosen one is kept.
+        Dim portName As String = ComboBoxKeyComPort.Text
+        ComboBoxKeyComPort.Items.Clear()
+        ComboBoxKeyComPort.Items.AddRange(IO.Ports.SerialPort.GetPortNames())
+        ComboBoxKeyComPort.Text = portName
+    End Sub
+
+    Private Sub ComboBoxKeyComPort2_Click(sender As Object, e As EventArgs) Handles ComboBoxKeyComPort2.Click
+        Dim portName As String = ComboBoxKeyComPort2.Text
+        ComboBoxKeyComPort2.Items.Clear()
+        ComboBoxKeyComPort2.Items.AddRange(IO.Ports.SerialPort.GetPortNames())
+        ComboBoxKeyComPort2.Text = portName
     End Sub
 
     Private Sub ComboBoxOutputDeviceJumper_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxOutputDeviceJumper.SelectedIndexChanged

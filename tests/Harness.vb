@@ -36,6 +36,10 @@ Public Module Harness
             Call New Ton2Oscillator120001.My.MyApplication().Run(New String() {})
         Finally
             RemoveHandler Application.ThreadException, onError
+            ' Forms the program left open end with it, as they do when its process ends.
+            For Each leftOpen In Application.OpenForms.Cast(Of Form)().ToList()
+                leftOpen.Dispose()
+            Next
         End Try
         If failure IsNot Nothing Then ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
@@ -56,10 +60,10 @@ Public Module Harness
     End Sub
 
     ''' <summary>Once a form of type T is shown, modal or not, hands it to act.</summary>
-    Public Sub WhenShown(Of T As Form)(act As Action(Of T))
+    Public Sub WhenShown(Of T As Form)(act As Action(Of T), Optional match As Func(Of T, Boolean) = Nothing)
         Dim watch As New System.Windows.Forms.Timer With {.Interval = 50}
         AddHandler watch.Tick, Sub()
-                                   Dim shown = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                   Dim shown = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible AndAlso (match Is Nothing OrElse match(f)))
                                    If shown Is Nothing Then Return
                                    watch.Dispose()
                                    act(shown)
