@@ -425,6 +425,41 @@ Partial Public Class FormMain
         End If
     End Sub
 
+    ''' <summary>
+    ''' Puts a chosen tone set's stored tone into the controls, as PlLoadOptions does for the
+    ''' remembered set. A set that was never stored has frequency 0 and leaves the tone as it is.
+    ''' </summary>
+    Private Sub PlRecallToneSet(StrToneType As String, DecToneFreequency As Decimal, StrToneGain As String)
+        If DecToneFreequency = 0 Then Exit Sub
+        ComboBoxKeyToneType.SelectedItem = StrToneType
+        NumericUpDownKeyFrequency.Value = DecToneFreequency
+        TrackBarToneGain.Value = StrToneGain
+    End Sub
+
+    Private Sub RadioButtonToneSetMain_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonToneSetMain.CheckedChanged
+        If RadioButtonToneSetMain.Checked = True Then PlRecallToneSet(StrOptionToneTypeMain, StrOptionToneFreequencyMain, StrOptionToneGainMain)
+    End Sub
+
+    Private Sub RadioButtonToneSet1_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonToneSet1.CheckedChanged
+        If RadioButtonToneSet1.Checked = True Then PlRecallToneSet(StrOptionToneTypeSet1, StrOptionToneFreequencySet1, StrOptionToneGainSet1)
+    End Sub
+
+    Private Sub RadioButtonToneSet2_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonToneSet2.CheckedChanged
+        If RadioButtonToneSet2.Checked = True Then PlRecallToneSet(StrOptionToneTypeSet2, StrOptionToneFreequencySet2, StrOptionToneGainSet2)
+    End Sub
+
+    Private Sub RadioButtonToneSet3_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonToneSet3.CheckedChanged
+        If RadioButtonToneSet3.Checked = True Then PlRecallToneSet(StrOptionToneTypeSet3, StrOptionToneFreequencySet3, StrOptionToneGainSet3)
+    End Sub
+
+    Private Sub RadioButtonToneSet4_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonToneSet4.CheckedChanged
+        If RadioButtonToneSet4.Checked = True Then PlRecallToneSet(StrOptionToneTypeSet4, StrOptionToneFreequencySet4, StrOptionToneGainSet4)
+    End Sub
+
+    Private Sub RadioButtonToneSet5_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonToneSet5.CheckedChanged
+        If RadioButtonToneSet5.Checked = True Then PlRecallToneSet(StrOptionToneTypeSet5, StrOptionToneFreequencySet5, StrOptionToneGainSet5)
+    End Sub
+
     Private Sub CheckBoxKeyComPort2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxKeyComPort2.CheckedChanged
         RadioButtonKeyOff.Checked = True
         If CheckBoxKeyComPort2.Checked = False Then
