@@ -425,6 +425,86 @@ Partial Public Class FormMain
         End If
     End Sub
 
+    Private Sub ButtonSoundRecord_Click(sender As Object, e As EventArgs) Handles ButtonSoundRecord.Click
+        ' Each recording is a new WAV file named from its start time, in the recordings folder.
+        IO.Directory.CreateDirectory(outputFilePath)
+        StrRecordedDateTimeFileNamePath = IO.Path.Combine(outputFilePath, Format(Now, "yyyyMMdd_HHmmss") & ".wav")
+        If CheckBoxSoundLoopback.Checked = False Then
+            flwaveIn = New WaveInEvent With {.DeviceNumber = ComboBoxInputDevice.SelectedIndex}
+            flwriter = New WaveFileWriter(StrRecordedDateTimeFileNamePath, flwaveIn.WaveFormat)
+            flwaveIn.StartRecording()
+        ElseIf CheckBoxSoundLoopback.Checked = True Then
+            lpwaveIn = New WaveIn With {.DeviceNumber = ComboBoxInputDevice.SelectedIndex}
+            ' Loopback records in 1 channel (Mono) or 2 (Stereo) at the device's default rate.
+            lpwaveIn.WaveFormat = New WaveFormat(lpwaveIn.WaveFormat.SampleRate, If(RadioButtonSoundLoopbackStereo.Checked, 2, 1))
+            lpwriter = New WaveFileWriter(StrRecordedDateTimeFileNamePath, lpwaveIn.WaveFormat)
+            lpwaveIn.StartRecording()
+        End If
+        ButtonSoundRecord.Enabled = False
+        ButtonSoundPlay.Enabled = False
+        ButtonSoundStop.Enabled = True
+    End Sub
+
+    ''' <summary>
+    ''' Ends the recording, whose RecordingStopped handler then finishes the file, or the playback,
+    ''' which TimerSoundPlayBack then releases.
+    ''' </summary>
+    Private Sub ButtonSoundStop_Click(sender As Object, e As EventArgs) Handles ButtonSoundStop.Click
+        ButtonSoundStop.Enabled = False
+        If flwaveIn IsNot Nothing Then flwaveIn.StopRecording()
+        If lpwaveIn IsNot Nothing Then lpwaveIn.StopRecording()
+        If flwaveOutPlay IsNot Nothing Then flwaveOutPlay.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' Runs once capture has stopped: completes the WAV file, releases the device and puts the
+    ''' buttons back.
+    ''' </summary>
+    Private Sub PlFinishRecording()
+        If flwriter IsNot Nothing Then flwriter.Dispose()
+        If lpwriter IsNot Nothing Then lpwriter.Dispose()
+        If flwaveIn IsNot Nothing Then flwaveIn.Dispose()
+        If lpwaveIn IsNot Nothing Then lpwaveIn.Dispose()
+        flwriter = Nothing
+        lpwriter = Nothing
+        flwaveIn = Nothing
+        lpwaveIn = Nothing
+        ButtonSoundRecord.Enabled = True
+        ButtonSoundPlay.Enabled = True
+        ButtonSoundStop.Enabled = False
+    End Sub
+
+    Private Sub ButtonSoundPlay_Click(sender As Object, e As EventArgs) Handles ButtonSoundPlay.Click
+        flreader = New AudioFileReader(StrRecordedDateTimeFileNamePath)
+        flwaveOutPlay = New WaveOut With {.DeviceNumber = ComboBoxOutputDevice.SelectedIndex}
+        flwaveOutPlay.Init(flreader)
+        flwaveOutPlay.Play()
+        TimerSoundPlayBack.Enabled = True
+        ButtonSoundRecord.Enabled = False
+        ButtonSoundPlay.Enabled = False
+        ButtonSoundStop.Enabled = True
+    End Sub
+
+    Private Sub TimerSoundPlayBack_Tick(sender As Object, e As EventArgs) Handles TimerSoundPlayBack.Tick
+        ' Once the playback has ended, or Stop has ended it, the player and the file are released.
+        If flwaveOutPlay.PlaybackState = PlaybackState.Stopped Then
+            TimerSoundPlayBack.Enabled = False
+            flwaveOutPlay.Dispose()
+            flreader.Dispose()
+            flwaveOutPlay = Nothing
+            flreader = Nothing
+            ButtonSoundRecord.Enabled = True
+            ButtonSoundPlay.Enabled = True
+            ButtonSoundStop.Enabled = False
+        End If
+    End Sub
+
+    Private Sub ButtonOpenRecordedList_Click(sender As Object, e As EventArgs) Handles ButtonOpenRecordedList.Click
+        ' The recordings folder is handed to the shell as a file URL, as the manual's URL is.
+        IO.Directory.CreateDirectory(outputFilePath)
+        System.Diagnostics.Process.Start(New Uri(outputFilePath).AbsoluteUri)
+    End Sub
+
     ''' <summary>
     ''' Puts a chosen tone set's stored tone into the controls, as PlLoadOptions does for the
     ''' remembered set. A set that was never stored has frequency 0 and leaves the tone as it is.

@@ -164,7 +164,7 @@ Partial Public Class FormMain
     Private WithEvents flwaveIn As WaveInEvent
     Private WithEvents lpwaveIn As WaveIn
     Private lpwaveOut As DirectSoundOut
-    Private outputFilePath As String
+    Private outputFilePath As String = IO.Path.Combine(Application.StartupPath, "Recorded")
     Private WithEvents cpwaveIn As WasapiLoopbackCapture
     Private cpWriter As Stream
     Private cprecordingData As MemoryStream
@@ -216,6 +216,7 @@ Partial Public Class FormMain
         ' This final flush makes sure the last captured blocks reach the stream once capture
         ' stops.
         If flwriter IsNot Nothing Then flwriter.Flush()
+        PlFinishRecording()
     End Sub
     Private Sub lpwaveIn_DataAvailable(ByVal sender As Object, ByVal e As WaveInEventArgs) Handles lpwaveIn.DataAvailable
         If lpwriter IsNot Nothing Then
@@ -228,6 +229,7 @@ Partial Public Class FormMain
 
     Private Sub lpwaveIn_RecordingStopped(sender As Object, e As StoppedEventArgs) Handles lpwaveIn.RecordingStopped
         If lpwriter IsNot Nothing Then lpwriter.Flush()
+        PlFinishRecording()
     End Sub
     Private Sub cpwaveIn_DataAvailable(sender As Object, e As WaveInEventArgs) Handles cpwaveIn.DataAvailable
         If cpWriter IsNot Nothing Then

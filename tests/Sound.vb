@@ -15,16 +15,17 @@ Public Module Sound
         If Not IO.File.Exists(file) Then Return {}
         Using reader As New WaveFileReader(file)
             Dim channels = reader.WaveFormat.Channels
-            Dim all(CInt(reader.SampleCount) * channels - 1) As Single
+            ' One frame more than the samples: NAudio cannot read an empty file into an empty array.
+            Dim all((CInt(reader.SampleCount) + 1) * channels - 1) As Single
             Dim count = reader.ToSampleProvider().Read(all, 0, all.Length)
             Return Enumerable.Range(0, count \ channels).Select(Function(i) all(i * channels)).ToArray()
         End Using
     End Function
 
     ''' <summary>The frequency of a tone, from its upward zero crossings.</summary>
-    Public Function Frequency(samples As Single()) As Double
+    Public Function Frequency(samples As Single(), Optional sampleRate As Integer = Rate) As Double
         Dim ups = Enumerable.Range(1, Math.Max(samples.Length - 1, 0)).Where(Function(i) samples(i - 1) < 0 AndAlso samples(i) >= 0).ToArray()
-        Return If(ups.Length < 2, 0, (ups.Length - 1) * Rate / (ups.Last() - ups.First()))
+        Return If(ups.Length < 2, 0, (ups.Length - 1) * sampleRate / (ups.Last() - ups.First()))
     End Function
 
     Public Function Peak(samples As Single()) As Double

@@ -23,6 +23,7 @@
 #define WHDR_PREPARED 2
 #define WHDR_INQUEUE 0x10
 #define MMSYSERR_BADDEVICEID 2
+#define MMSYSERR_INVALHANDLE 5
 #define OUT_DEVICES 2
 #define IN_DEVICES 1
 
@@ -59,6 +60,27 @@ typedef struct {
     pthread_mutex_t mu;
     pthread_cond_t cv;
 } Device;
+
+/* Open devices; a call with any other handle is refused, as winmm.dll does. */
+static Device *open_devices[64];
+static pthread_mutex_t open_mu = PTHREAD_MUTEX_INITIALIZER;
+
+/* Holds open_mu while the handle is in use; returns 0 when the handle is not an open device. */
+static int use(Device *d)
+{
+    pthread_mutex_lock(&open_mu);
+    for (size_t i = 0; d && i < sizeof open_devices / sizeof *open_devices; i++)
+        if (open_devices[i] == d)
+            return 1;
+    pthread_mutex_unlock(&open_mu);
+    return 0;
+}
+
+static int done(int result)
+{
+    pthread_mutex_unlock(&open_mu);
+    return result;
+}
 
 /* Sets a Mono event handle: System.Threading.NativeEventCalls.SetEvent_internal(IntPtr). The
  * thread is attached only for the call, so that a device left open never holds the runtime at exit. */
@@ -247,6 +269,13 @@ static int open_device(Device **out, uintptr_t id, const WAVEFORMATEX *fmt, void
     else
         open_wav_out(d, number);
     pthread_create(&d->thread, NULL, run_device, d);
+    pthread_mutex_lock(&open_mu);
+    for (size_t i = 0; i < sizeof open_devices / sizeof *open_devices; i++)
+        if (!open_devices[i]) {
+            open_devices[i] = d;
+            break;
+        }
+    pthread_mutex_unlock(&open_mu);
     *out = d;
     return 0;
 }
@@ -294,6 +323,10 @@ static int queue(Device *d, WAVEHDR *h)
 
 static int close_device(Device *d)
 {
+    for (size_t i = 0; i < sizeof open_devices / sizeof *open_devices; i++)
+        if (open_devices[i] == d)
+            open_devices[i] = NULL;
+    pthread_mutex_unlock(&open_mu);
     reset(d);
     pthread_mutex_lock(&d->mu);
     d->closing = 1;
@@ -339,11 +372,11 @@ int waveOutOpen(Device **h, uintptr_t id, const WAVEFORMATEX *fmt, void *cb, voi
 }
 int waveOutPrepareHeader(Device *d, WAVEHDR *h, uint32_t size) { return set_flag(h, WHDR_PREPARED, 1); }
 int waveOutUnprepareHeader(Device *d, WAVEHDR *h, uint32_t size) { return set_flag(h, WHDR_PREPARED, 0); }
-int waveOutWrite(Device *d, WAVEHDR *h, uint32_t size) { return queue(d, h); }
-int waveOutPause(Device *d) { return set_running(d, 0); }
-int waveOutRestart(Device *d) { return set_running(d, 1); }
-int waveOutReset(Device *d) { return reset(d); }
-int waveOutClose(Device *d) { return close_device(d); }
+int waveOutWrite(Device *d, WAVEHDR *h, uint32_t size) { return use(d) ? done(queue(d, h)) : MMSYSERR_INVALHANDLE; }
+int waveOutPause(Device *d) { return use(d) ? done(set_running(d, 0)) : MMSYSERR_INVALHANDLE; }
+int waveOutRestart(Device *d) { return use(d) ? done(set_running(d, 1)) : MMSYSERR_INVALHANDLE; }
+int waveOutReset(Device *d) { return use(d) ? done(reset(d)) : MMSYSERR_INVALHANDLE; }
+int waveOutClose(Device *d) { return use(d) ? close_device(d) : MMSYSERR_INVALHANDLE; }
 
 int waveInGetNumDevs(void) { return IN_DEVICES; }
 int waveInGetDevCaps(uintptr_t id, void *caps, uint32_t size) { return get_caps(id, caps, size, 1); }
@@ -353,8 +386,8 @@ int waveInOpen(Device **h, uintptr_t id, const WAVEFORMATEX *fmt, void *cb, void
 }
 int waveInPrepareHeader(Device *d, WAVEHDR *h, uint32_t size) { return set_flag(h, WHDR_PREPARED, 1); }
 int waveInUnprepareHeader(Device *d, WAVEHDR *h, uint32_t size) { return set_flag(h, WHDR_PREPARED, 0); }
-int waveInAddBuffer(Device *d, WAVEHDR *h, uint32_t size) { return queue(d, h); }
-int waveInStart(Device *d) { return set_running(d, 1); }
-int waveInStop(Device *d) { return set_running(d, 0); }
-int waveInReset(Device *d) { return reset(d); }
-int waveInClose(Device *d) { return close_device(d); }
+int waveInAddBuffer(Device *d, WAVEHDR *h, uint32_t size) { return use(d) ? done(queue(d, h)) : MMSYSERR_INVALHANDLE; }
+int waveInStart(Device *d) { return use(d) ? done(set_running(d, 1)) : MMSYSERR_INVALHANDLE; }
+int waveInStop(Device *d) { return use(d) ? done(set_running(d, 0)) : MMSYSERR_INVALHANDLE; }
+int waveInReset(Device *d) { return use(d) ? done(reset(d)) : MMSYSERR_INVALHANDLE; }
+int waveInClose(Device *d) { return use(d) ? close_device(d) : MMSYSERR_INVALHANDLE; }
