@@ -540,6 +540,41 @@ Partial Public Class FormMain
         If RadioButtonToneSet5.Checked = True Then PlRecallToneSet(StrOptionToneTypeSet5, StrOptionToneFreequencySet5, StrOptionToneGainSet5)
     End Sub
 
+    ''' <summary>
+    ''' Opens the chat site in Chrome driven by Selenium, and starts the auto-join. While the browser
+    ''' runs, a later click goes back to the site in it instead of opening another.
+    ''' </summary>
+    Private Sub ButtonGoDitDahChat_Click(sender As Object, e As EventArgs) Handles ButtonGoDitDahChat.Click
+        If BlExecSelenium = False Then
+            WebDriver = New OpenQA.Selenium.Chrome.ChromeDriver()
+            BlExecSelenium = True
+        End If
+        ' A site that cannot be reached leaves the browser on its error page.
+        Try
+            WebDriver.Navigate().GoToUrl(DITDAHCHAT_URL)
+        Catch ex As OpenQA.Selenium.WebDriverException
+        End Try
+        TimerAutoJoinMessage.Enabled = True
+    End Sub
+
+    Private Sub TimerAutoJoinMessage_Tick(sender As Object, e As EventArgs) Handles TimerAutoJoinMessage.Tick
+        ' The chosen name is typed once into the page's focused field and sent with Enter.
+        TimerAutoJoinMessage.Enabled = False
+        If StrOptionSelectUserName = "USER" Then
+            WebDriver.SwitchTo().ActiveElement().SendKeys(TextBoxUserName.Text & OpenQA.Selenium.Keys.Enter)
+        ElseIf StrOptionSelectUserName = "SUB" Then
+            WebDriver.SwitchTo().ActiveElement().SendKeys(TextBoxSubName.Text & OpenQA.Selenium.Keys.Enter)
+        End If
+    End Sub
+
+    Private Sub RadioButtonUserName_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonUserName.CheckedChanged
+        If RadioButtonUserName.Checked = True Then StrOptionSelectUserName = "USER"
+    End Sub
+
+    Private Sub RadioButtonSubName_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonSubName.CheckedChanged
+        If RadioButtonSubName.Checked = True Then StrOptionSelectUserName = "SUB"
+    End Sub
+
     Private Sub CheckBoxKeyComPort2_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBoxKeyComPort2.CheckedChanged
         RadioButtonKeyOff.Checked = True
         If CheckBoxKeyComPort2.Checked = False Then
