@@ -82,24 +82,22 @@ static int done(int result)
     return result;
 }
 
-/* Sets a Mono event handle: System.Threading.NativeEventCalls.SetEvent_internal(IntPtr). The
- * thread is attached only for the call, so that a device left open never holds the runtime at exit. */
+/* Sets a Mono event handle: NAudio's event handles are Mono's own, not Win32's. The thread is
+ * attached to Mono only for the call to System.Threading.NativeEventCalls.SetEvent_internal, then
+ * fully detached again, so that neither the garbage collector nor the end of the program ever
+ * waits for it. */
 static void signal_event(void *handle)
 {
-    static void *(*invoke)(void *, void *, void **, void **);
-    static void *(*attach)(void *);
-    static void (*detach)(void *);
-    static void *(*root)(void), *method;
+    void *(*root)(void) = dlsym(RTLD_DEFAULT, "mono_get_root_domain");
+    void *(*attach)(void *) = dlsym(RTLD_DEFAULT, "mono_thread_attach");
+    void (*detach)(void *) = dlsym(RTLD_DEFAULT, "mono_thread_detach");
+    void (*forget)(void) = dlsym(RTLD_DEFAULT, "mono_thread_info_detach");
     void *(*corlib)(void) = dlsym(RTLD_DEFAULT, "mono_get_corlib");
     void *(*cls)(void *, const char *, const char *) = dlsym(RTLD_DEFAULT, "mono_class_from_name");
     void *(*find)(void *, const char *, int) = dlsym(RTLD_DEFAULT, "mono_class_get_method_from_name");
-    if (!invoke) {
-        root = dlsym(RTLD_DEFAULT, "mono_get_root_domain");
-        attach = dlsym(RTLD_DEFAULT, "mono_thread_attach");
-        detach = dlsym(RTLD_DEFAULT, "mono_thread_detach");
-        invoke = dlsym(RTLD_DEFAULT, "mono_runtime_invoke");
-    }
-    if (!root || !attach || !detach || !invoke || !corlib || !cls || !find)
+    void *(*invoke)(void *, void *, void **, void **) = dlsym(RTLD_DEFAULT, "mono_runtime_invoke");
+    static void *method;
+    if (!root || !attach || !detach || !forget || !corlib || !cls || !find || !invoke)
         return;
     void *thread = attach(root());
     if (!method)
@@ -108,6 +106,7 @@ static void signal_event(void *handle)
     if (method)
         invoke(method, NULL, args, NULL);
     detach(thread);
+    forget();
 }
 
 static void write_wav_sizes(Device *d)
