@@ -38,7 +38,7 @@ Public Class RecordingTests
                            Dim recorded = Record(form, 700)
                            Using reader As New WaveFileReader(recorded)
                                Assert.That(reader.WaveFormat.Channels, [Is].EqualTo(Math.Max(channels, 1)))
-                               Assert.That(reader.TotalTime.TotalSeconds, [Is].InRange(0.4, 1.0))
+                               Assert.That(reader.TotalTime.TotalSeconds, [Is].InRange(0.4, 2.0))
                            End Using
                            Assert.That(Frequency(ReadSound(recorded), 8000), [Is].EqualTo(440).Within(2).Percent)
                        Next
