@@ -590,19 +590,13 @@ Partial Public Class FormMain
         CheckBoxKeyComPort2.Checked = True
     End Sub
 
-    Private Sub ComboBoxKeyComPort_Click(sender As Object, e As EventArgs) Handles ComboBoxKeyComPort.Click
-        ' The port names are read again, as at load, and the chosen one is kept.
-        Dim portName As String = ComboBoxKeyComPort.Text
-        ComboBoxKeyComPort.Items.Clear()
-        ComboBoxKeyComPort.Items.AddRange(IO.Ports.SerialPort.GetPortNames())
-        ComboBoxKeyComPort.Text = portName
-    End Sub
-
-    Private Sub ComboBoxKeyComPort2_Click(sender As Object, e As EventArgs) Handles ComboBoxKeyComPort2.Click
-        Dim portName As String = ComboBoxKeyComPort2.Text
-        ComboBoxKeyComPort2.Items.Clear()
-        ComboBoxKeyComPort2.Items.AddRange(IO.Ports.SerialPort.GetPortNames())
-        ComboBoxKeyComPort2.Text = portName
+    Private Sub ComboBoxKeyComPort_Click(sender As Object, e As EventArgs) Handles ComboBoxKeyComPort.Click, ComboBoxKeyComPort2.Click
+        ' The clicked list reads the port names again, as at load, and keeps the chosen one.
+        Dim portList As ComboBox = CType(sender, ComboBox)
+        Dim portName As String = portList.Text
+        portList.Items.Clear()
+        portList.Items.AddRange(IO.Ports.SerialPort.GetPortNames())
+        portList.Text = portName
     End Sub
 
     Private Sub ComboBoxOutputDeviceJumper_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxOutputDeviceJumper.SelectedIndexChanged

@@ -88,15 +88,20 @@ static int done(int result)
  * waits for it. */
 static void signal_event(void *handle)
 {
-    void *(*root)(void) = dlsym(RTLD_DEFAULT, "mono_get_root_domain");
-    void *(*attach)(void *) = dlsym(RTLD_DEFAULT, "mono_thread_attach");
-    void (*detach)(void *) = dlsym(RTLD_DEFAULT, "mono_thread_detach");
-    void (*forget)(void) = dlsym(RTLD_DEFAULT, "mono_thread_info_detach");
-    void *(*corlib)(void) = dlsym(RTLD_DEFAULT, "mono_get_corlib");
-    void *(*cls)(void *, const char *, const char *) = dlsym(RTLD_DEFAULT, "mono_class_from_name");
-    void *(*find)(void *, const char *, int) = dlsym(RTLD_DEFAULT, "mono_class_get_method_from_name");
-    void *(*invoke)(void *, void *, void **, void **) = dlsym(RTLD_DEFAULT, "mono_runtime_invoke");
+    static void *(*root)(void), *(*attach)(void *), (*detach)(void *), (*forget)(void);
+    static void *(*corlib)(void), *(*cls)(void *, const char *, const char *);
+    static void *(*find)(void *, const char *, int), *(*invoke)(void *, void *, void **, void **);
     static void *method;
+    if (!invoke) {
+        root = dlsym(RTLD_DEFAULT, "mono_get_root_domain");
+        attach = dlsym(RTLD_DEFAULT, "mono_thread_attach");
+        detach = dlsym(RTLD_DEFAULT, "mono_thread_detach");
+        forget = dlsym(RTLD_DEFAULT, "mono_thread_info_detach");
+        corlib = dlsym(RTLD_DEFAULT, "mono_get_corlib");
+        cls = dlsym(RTLD_DEFAULT, "mono_class_from_name");
+        find = dlsym(RTLD_DEFAULT, "mono_class_get_method_from_name");
+        invoke = dlsym(RTLD_DEFAULT, "mono_runtime_invoke");
+    }
     if (!root || !attach || !detach || !forget || !corlib || !cls || !find || !invoke)
         return;
     void *thread = attach(root());
@@ -205,11 +210,7 @@ static void *run_device(void *arg)
         WAVEHDR *h = d->head;
         uint64_t rate = d->fmt.nAvgBytesPerSec ? d->fmt.nAvgBytesPerSec : 1;
         uint64_t due = last + (uint64_t)(h->dwBufferLength - d->pos) * 1000000000u / rate;
-        struct timespec until;
-        clock_gettime(CLOCK_MONOTONIC, &until);
-        uint64_t wait = due > now_ns() ? due - now_ns() : 0;
-        until.tv_sec += (time_t)((until.tv_nsec + wait) / 1000000000u);
-        until.tv_nsec = (long)((until.tv_nsec + wait) % 1000000000u);
+        struct timespec until = { (time_t)(due / 1000000000u), (long)(due % 1000000000u) };
         pthread_cond_timedwait(&d->cv, &d->mu, &until);
         uint64_t now = now_ns();
         if (d->head != h || !d->running || d->closing) {
