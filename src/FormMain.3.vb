@@ -612,9 +612,15 @@ Partial Public Class FormMain
 
     ''' <summary>
     ''' In CTS mode the CTS level keys the tone, and in DSR mode the DSR level does. In both modes
-    ''' the level is copied to port 2 when it is enabled.
+    ''' the level is copied to port 2 when it is enabled. The port raises this on a thread of its
+    ''' own, so the form's thread runs it, where a Key Off that came first has left no player.
     ''' </summary>
     Private Sub SerialPortKey_PinChanged(sender As Object, e As IO.Ports.SerialPinChangedEventArgs) Handles SerialPortKey.PinChanged
+        If InvokeRequired = True Then
+            BeginInvoke(New IO.Ports.SerialPinChangedEventHandler(AddressOf SerialPortKey_PinChanged), sender, e)
+            Exit Sub
+        End If
+        If waveOutTone Is Nothing Then Exit Sub
         If RadioButtonComCts.Checked = True Then
             If SerialPortKey.CtsHolding = True And CheckBoxKeyComPort2.Checked = True Then
                 SerialPortKey2.RtsEnable = True

@@ -1,10 +1,31 @@
 Imports System.IO.Ports
+Imports System.Reflection
 
 ''' <summary>Serial keying and the port-2 mirror, through the null-modem stand-in (stubs/serial).</summary>
 Public Class SerialTests
     Inherits ProgramTest
 
     Private Const KeyPort = "/dev/ttyUSB90", KeyPartner = "/dev/ttyUSB91", MirrorPort = "/dev/ttyUSB92", MirrorPartner = "/dev/ttyUSB93"
+
+    ''' <summary>
+    ''' Raises the port's PinChanged on a thread of its own, as the runtime's event thread does (Mono
+    ''' never raises it itself); returns what the handler threw there.
+    ''' </summary>
+    Private Shared Function RaisePinChangedFromAnotherThread(port As SerialPort) As Exception
+        Dim raiser = GetType(SerialPort).GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic).Single(Function(m) m.GetParameters().Select(Function(p) p.ParameterType).SequenceEqual({GetType(SerialPinChangedEventArgs)}))
+        Dim args = Activator.CreateInstance(GetType(SerialPinChangedEventArgs), BindingFlags.Instance Or BindingFlags.NonPublic, Nothing, {SerialPinChange.CtsChanged}, Nothing)
+        Dim thrown As Exception = Nothing
+        Dim eventThread As New Threading.Thread(Sub()
+                                                    Try
+                                                        raiser.Invoke(port, {args})
+                                                    Catch ex As TargetInvocationException
+                                                        thrown = ex.InnerException
+                                                    End Try
+                                                End Sub)
+        eventThread.Start()
+        eventThread.Join()
+        Return thrown
+    End Function
 
     <Test>
     Public Sub CtsOrDsrLineKeysTheToneWhileItIsUp()
@@ -30,6 +51,10 @@ Public Class SerialTests
                                form.RadioButtonKeyOff.Checked = True
                                Assert.That(form.ComboBoxKeyComPort.Enabled, "Key Off closes the port")
                            Next
+                           ' A line change that the port reports just as Key Off runs keys nothing.
+                           Assert.That(RaisePinChangedFromAnotherThread(form.SerialPortKey), [Is].Null)
+                           Pause(200)
+                           Assert.That(form.ButtonKey.BackColor, [Is].EqualTo(Drawing.SystemColors.Control))
                        End Sub)
         End Using
     End Sub
