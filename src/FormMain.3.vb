@@ -342,9 +342,11 @@ Partial Public Class FormMain
 
     ''' <summary>
     ''' Each tick reads the current pin level and sets the output to match. A missed PinChanged is
-    ''' therefore corrected on the next tick.
+    ''' therefore corrected on the next tick. A tick while Key On still shows a port message has no
+    ''' player yet, and keys nothing.
     ''' </summary>
     Private Sub TimerKeyingComPort_Tick(sender As Object, e As EventArgs) Handles TimerKeyingComPort.Tick
+        If waveOutTone Is Nothing Then Exit Sub
         If RadioButtonComCts.Checked = True Then
             ' The branches that check port 2 come first, so the mirror line is driven whenever
             ' port 2 is enabled. The later branches only key the tone.

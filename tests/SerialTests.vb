@@ -115,14 +115,20 @@ Public Class SerialTests
         Dim caption As String = Nothing
         RunProgram(Sub(form)
                        form.RadioButtonKeyingSerial.Checked = True
-                       form.ComboBoxKeyComPort.Text = ""
-                       WhenShown(Of Form)(Sub(box)
-                                              caption = box.Text
-                                              box.Close()
-                                          End Sub, Function(box) Not TypeOf box Is FormMain)
-                       form.RadioButtonKeyOn.Checked = True
-                       Assert.That(caption, [Is].EqualTo("Error"))
-                       Assert.That(form.ButtonKey.Enabled)
+                       For Each port In {"", KeyPort}
+                           form.ComboBoxKeyComPort.Text = port
+                           ' Then port 2 is blank, and port 1's keying timer runs while the message is up.
+                           form.CheckBoxKeyComPort2.Checked = port <> ""
+                           caption = Nothing
+                           WhenShown(Of Form)(Sub(box)
+                                                  caption = box.Text
+                                                  box.Close()
+                                              End Sub, Function(box) Not TypeOf box Is FormMain)
+                           form.RadioButtonKeyOn.Checked = True
+                           Assert.That(caption, [Is].EqualTo("Error"))
+                           Assert.That(form.ButtonKey.Enabled)
+                           Assert.That(form.ComboBoxKeyComPort.Enabled, [Is].EqualTo(port = ""), "a chosen port 1 opens")
+                       Next
                    End Sub)
     End Sub
 End Class
