@@ -26,12 +26,13 @@ Partial Public Class FormMain
                             SerialPortKey.PortName = ComboBoxKeyComPort.SelectedItem.ToString
                             SerialPortKey.Open()
                             ' The combo box stays disabled while the port is open and is enabled
-                            ' again on Key Off. If Open fails, the catch swallows the error and
-                            ' the combo box stays enabled.
+                            ' again on Key Off. If Open fails, the error is shown and the combo
+                            ' box stays enabled.
                             ComboBoxKeyComPort.Enabled = False
                             ' The timer reads the CTS or DSR line and keys the tone until Key Off.
                             TimerKeyingComPort.Enabled = True
-                        Catch
+                        Catch ex As Exception
+                            MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
                         End Try
                     End If
                 End If
@@ -55,7 +56,8 @@ Partial Public Class FormMain
                             SerialPortKey2.PortName = ComboBoxKeyComPort2.SelectedItem.ToString
                             SerialPortKey2.Open()
                             ComboBoxKeyComPort2.Enabled = False
-                        Catch
+                        Catch ex As Exception
+                            MsgBox(ex.Message, MsgBoxStyle.Critical, "Error")
                         End Try
                     End If
                 End If
