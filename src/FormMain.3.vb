@@ -116,14 +116,18 @@ Partial Public Class FormMain
                 sgMonitor.Frequency = NumericUpDownKeyFrequency.Value
                 waveOutToneMonitor = New WaveOut
                 ' SelectedIndex is used as the device number because the output lists are filled
-                ' in WaveOut device order, starting at 0.
+                ' in WaveOut device order, starting at 0. The players made above are released
+                ' before they are replaced.
+                waveOutTone.Dispose()
                 waveOutTone = New WaveOutEvent With {.DeviceNumber = ComboBoxOutputDevice.SelectedIndex}
+                waveOutToneMonitor.Dispose()
                 waveOutToneMonitor = New WaveOutEvent With {.DeviceNumber = ComboBoxOutputDeviceJumper.SelectedIndex}
                 ' Each player gets its own SampleToWaveProvider over its own generator, set up the
                 ' same way, so both outputs carry the same tone.
                 waveOutTone.Init(New SampleToWaveProvider(sg))
                 waveOutToneMonitor.Init(New SampleToWaveProvider(sgMonitor))
             ElseIf CheckBoxCrossSoundDevice.Checked = False Then
+                waveOutTone.Dispose()
                 waveOutTone = New WaveOutEvent With {.DeviceNumber = ComboBoxOutputDevice.SelectedIndex}
                 waveOutTone.Init(New SampleToWaveProvider(sg))
             End If
