@@ -276,9 +276,14 @@ Partial Public Class FormMain
         ElseIf RadioButtonSoundLoopbackStereo.Checked = True Then
             StrOptionSoundLoopbackStOrMono = "STEREO"
         End If
-        ' Only the slot whose radio button is checked is refreshed from the controls, name
-        ' included. The other slots keep whatever PlLoadOptions or an earlier save put in them.
-        ' Text typed into an unselected set's name box is therefore not saved.
+        ' Every set's name is taken from its own box, chosen or not. Only the slot whose radio
+        ' button is checked has its tone refreshed from the controls. The other slots keep
+        ' whatever PlLoadOptions or an earlier save put in them.
+        StrOptionToneSet1Name = TextBoxToneSet1.Text
+        StrOptionToneSet2Name = TextBoxToneSet2.Text
+        StrOptionToneSet3Name = TextBoxToneSet3.Text
+        StrOptionToneSet4Name = TextBoxToneSet4.Text
+        StrOptionToneSet5Name = TextBoxToneSet5.Text
         If RadioButtonToneSetMain.Checked = True Then
             StrOptionToneTypeMain = ComboBoxKeyToneType.Text
             StrOptionToneFreequencyMain = NumericUpDownKeyFrequency.Value
@@ -286,27 +291,22 @@ Partial Public Class FormMain
             ' becomes "7".
             StrOptionToneGainMain = TrackBarToneGain.Value
         ElseIf RadioButtonToneSet1.Checked = True Then
-            StrOptionToneSet1Name = TextBoxToneSet1.Text
             StrOptionToneTypeSet1 = ComboBoxKeyToneType.Text
             StrOptionToneFreequencySet1 = NumericUpDownKeyFrequency.Value
             StrOptionToneGainSet1 = TrackBarToneGain.Value
         ElseIf RadioButtonToneSet2.Checked = True Then
-            StrOptionToneSet2Name = TextBoxToneSet2.Text
             StrOptionToneTypeSet2 = ComboBoxKeyToneType.Text
             StrOptionToneFreequencySet2 = NumericUpDownKeyFrequency.Value
             StrOptionToneGainSet2 = TrackBarToneGain.Value
         ElseIf RadioButtonToneSet3.Checked = True Then
-            StrOptionToneSet3Name = TextBoxToneSet3.Text
             StrOptionToneTypeSet3 = ComboBoxKeyToneType.Text
             StrOptionToneFreequencySet3 = NumericUpDownKeyFrequency.Value
             StrOptionToneGainSet3 = TrackBarToneGain.Value
         ElseIf RadioButtonToneSet4.Checked = True Then
-            StrOptionToneSet4Name = TextBoxToneSet4.Text
             StrOptionToneTypeSet4 = ComboBoxKeyToneType.Text
             StrOptionToneFreequencySet4 = NumericUpDownKeyFrequency.Value
             StrOptionToneGainSet4 = TrackBarToneGain.Value
         ElseIf RadioButtonToneSet5.Checked = True Then
-            StrOptionToneSet5Name = TextBoxToneSet5.Text
             StrOptionToneTypeSet5 = ComboBoxKeyToneType.Text
             StrOptionToneFreequencySet5 = NumericUpDownKeyFrequency.Value
             StrOptionToneGainSet5 = TrackBarToneGain.Value
