@@ -99,7 +99,7 @@ Partial Class FormMain
         Me.GroupBox1.Controls.Add(Me.Label1)
         Me.GroupBox1.Controls.Add(Me.ComboBoxInputDevice)
         Me.GroupBox1.Controls.Add(Me.ComboBoxOutputDevice)
-        Me.GroupBox1.Location = New System.Drawing.Point(OPTION_TONE_SET1_NAME, OPTION_SUB_NAME)
+        Me.GroupBox1.Location = New System.Drawing.Point(13, 37)
         Me.GroupBox1.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.GroupBox1.Name = "GroupBox1"
         Me.GroupBox1.Padding = New System.Windows.Forms.Padding(4, 3, 4, 3)
@@ -114,7 +114,7 @@ Partial Class FormMain
         Me.Label5.Location = New System.Drawing.Point(8, 135)
         Me.Label5.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(108, OPTION_TONE_SET1_NAME)
+        Me.Label5.Size = New System.Drawing.Size(108, 13)
         Me.Label5.TabIndex = 6
         Me.Label5.Text = "Monitor Output"
         '
@@ -122,9 +122,9 @@ Partial Class FormMain
         '
         Me.ComboBoxOutputDeviceJumper.Enabled = False
         Me.ComboBoxOutputDeviceJumper.FormattingEnabled = True
-        Me.ComboBoxOutputDeviceJumper.Location = New System.Drawing.Point(OPTION_TONE_SET3_GAIN, 152)
+        Me.ComboBoxOutputDeviceJumper.Location = New System.Drawing.Point(24, 152)
         Me.ComboBoxOutputDeviceJumper.Name = "ComboBoxOutputDeviceJumper"
-        Me.ComboBoxOutputDeviceJumper.Size = New System.Drawing.Size(297, OPTION_TONE_SET3_NAME)
+        Me.ComboBoxOutputDeviceJumper.Size = New System.Drawing.Size(297, 21)
         Me.ComboBoxOutputDeviceJumper.TabIndex = 5
         '
         'CheckBoxCrossSoundDevice
@@ -132,7 +132,7 @@ Partial Class FormMain
         Me.CheckBoxCrossSoundDevice.AutoSize = True
         Me.CheckBoxCrossSoundDevice.Location = New System.Drawing.Point(101, 0)
         Me.CheckBoxCrossSoundDevice.Name = "CheckBoxCrossSoundDevice"
-        Me.CheckBoxCrossSoundDevice.Size = New System.Drawing.Size(244, OPTION_TONE_SET2_NAME)
+        Me.CheckBoxCrossSoundDevice.Size = New System.Drawing.Size(244, 17)
         Me.CheckBoxCrossSoundDevice.TabIndex = 4
         Me.CheckBoxCrossSoundDevice.Text = "Tone Monitor(Input => M.Output)"
         Me.CheckBoxCrossSoundDevice.UseVisualStyleBackColor = True
@@ -143,36 +143,36 @@ Partial Class FormMain
         Me.Label2.Location = New System.Drawing.Point(8, 82)
         Me.Label2.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.Label2.Name = "Label2"
-        Me.Label2.Size = New System.Drawing.Size(126, OPTION_TONE_SET1_NAME)
+        Me.Label2.Size = New System.Drawing.Size(126, 13)
         Me.Label2.TabIndex = 3
         Me.Label2.Text = "Input(Microphone)"
         '
         'Label1
         '
         Me.Label1.AutoSize = True
-        Me.Label1.Location = New System.Drawing.Point(8, OPTION_TONE_SET5_TYPE)
+        Me.Label1.Location = New System.Drawing.Point(8, 30)
         Me.Label1.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(114, OPTION_TONE_SET1_NAME)
+        Me.Label1.Size = New System.Drawing.Size(114, 13)
         Me.Label1.TabIndex = 2
         Me.Label1.Text = "Output(Speaker)"
         '
         'ComboBoxInputDevice
         '
         Me.ComboBoxInputDevice.FormattingEnabled = True
-        Me.ComboBoxInputDevice.Location = New System.Drawing.Point(OPTION_TONE_SET3_GAIN, 99)
+        Me.ComboBoxInputDevice.Location = New System.Drawing.Point(24, 99)
         Me.ComboBoxInputDevice.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.ComboBoxInputDevice.Name = "ComboBoxInputDevice"
-        Me.ComboBoxInputDevice.Size = New System.Drawing.Size(297, OPTION_TONE_SET3_NAME)
+        Me.ComboBoxInputDevice.Size = New System.Drawing.Size(297, 21)
         Me.ComboBoxInputDevice.TabIndex = 1
         '
         'ComboBoxOutputDevice
         '
         Me.ComboBoxOutputDevice.FormattingEnabled = True
-        Me.ComboBoxOutputDevice.Location = New System.Drawing.Point(OPTION_TONE_SET3_GAIN, 46)
+        Me.ComboBoxOutputDevice.Location = New System.Drawing.Point(24, 46)
         Me.ComboBoxOutputDevice.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.ComboBoxOutputDevice.Name = "ComboBoxOutputDevice"
-        Me.ComboBoxOutputDevice.Size = New System.Drawing.Size(297, OPTION_TONE_SET3_NAME)
+        Me.ComboBoxOutputDevice.Size = New System.Drawing.Size(297, 21)
         Me.ComboBoxOutputDevice.TabIndex = 0
         '
         'GroupBox2
@@ -190,7 +190,7 @@ Partial Class FormMain
         Me.GroupBox2.Controls.Add(Me.ComboBoxKeyToneType)
         Me.GroupBox2.Controls.Add(Me.RadioButtonKeyOff)
         Me.GroupBox2.Controls.Add(Me.RadioButtonKeyOn)
-        Me.GroupBox2.Location = New System.Drawing.Point(OPTION_TONE_SET1_TYPE, 270)
+        Me.GroupBox2.Location = New System.Drawing.Point(14, 270)
         Me.GroupBox2.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.GroupBox2.Name = "GroupBox2"
         Me.GroupBox2.Padding = New System.Windows.Forms.Padding(4, 3, 4, 3)
@@ -201,10 +201,10 @@ Partial Class FormMain
         '
         'Button2
         '
-        Me.Button2.Location = New System.Drawing.Point(143, OPTION_TONE_SET4_TYPE)
+        Me.Button2.Location = New System.Drawing.Point(143, 26)
         Me.Button2.Name = "Button2"
-        Me.Button2.Size = New System.Drawing.Size(61, OPTION_TONE_SET3_TYPE)
-        Me.Button2.TabIndex = OPTION_TONE_SETMAIN_GAIN
+        Me.Button2.Size = New System.Drawing.Size(61, 22)
+        Me.Button2.TabIndex = 12
         Me.Button2.Text = "Button2"
         Me.Button2.UseVisualStyleBackColor = True
         Me.Button2.Visible = False
@@ -222,10 +222,10 @@ Partial Class FormMain
         Me.GroupBox6.Controls.Add(Me.RadioButtonToneSet3)
         Me.GroupBox6.Controls.Add(Me.RadioButtonToneSet2)
         Me.GroupBox6.Controls.Add(Me.RadioButtonToneSet1)
-        Me.GroupBox6.Location = New System.Drawing.Point(204, OPTION_TONE_SET2_TYPE)
+        Me.GroupBox6.Location = New System.Drawing.Point(204, 18)
         Me.GroupBox6.Name = "GroupBox6"
         Me.GroupBox6.Size = New System.Drawing.Size(149, 190)
-        Me.GroupBox6.TabIndex = OPTION_TONE_SETMAIN_FREEQUENCY
+        Me.GroupBox6.TabIndex = 11
         Me.GroupBox6.TabStop = False
         Me.GroupBox6.Text = "Tone Set Memory"
         '
@@ -233,14 +233,14 @@ Partial Class FormMain
         '
         Me.TextBoxToneSet5.Location = New System.Drawing.Point(43, 161)
         Me.TextBoxToneSet5.Name = "TextBoxToneSet5"
-        Me.TextBoxToneSet5.Size = New System.Drawing.Size(100, OPTION_TONE_SET2_GAIN)
-        Me.TextBoxToneSet5.TabIndex = OPTION_TONE_SETMAIN_TYPE
+        Me.TextBoxToneSet5.Size = New System.Drawing.Size(100, 20)
+        Me.TextBoxToneSet5.TabIndex = 10
         '
         'TextBoxToneSet4
         '
         Me.TextBoxToneSet4.Location = New System.Drawing.Point(43, 133)
         Me.TextBoxToneSet4.Name = "TextBoxToneSet4"
-        Me.TextBoxToneSet4.Size = New System.Drawing.Size(100, OPTION_TONE_SET2_GAIN)
+        Me.TextBoxToneSet4.Size = New System.Drawing.Size(100, 20)
         Me.TextBoxToneSet4.TabIndex = 9
         '
         'RadioButtonToneSet5
@@ -248,7 +248,7 @@ Partial Class FormMain
         Me.RadioButtonToneSet5.AutoSize = True
         Me.RadioButtonToneSet5.Location = New System.Drawing.Point(4, 162)
         Me.RadioButtonToneSet5.Name = "RadioButtonToneSet5"
-        Me.RadioButtonToneSet5.Size = New System.Drawing.Size(43, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonToneSet5.Size = New System.Drawing.Size(43, 17)
         Me.RadioButtonToneSet5.TabIndex = 8
         Me.RadioButtonToneSet5.Text = "[5]"
         Me.RadioButtonToneSet5.UseVisualStyleBackColor = True
@@ -258,7 +258,7 @@ Partial Class FormMain
         Me.RadioButtonToneSet4.AutoSize = True
         Me.RadioButtonToneSet4.Location = New System.Drawing.Point(4, 133)
         Me.RadioButtonToneSet4.Name = "RadioButtonToneSet4"
-        Me.RadioButtonToneSet4.Size = New System.Drawing.Size(43, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonToneSet4.Size = New System.Drawing.Size(43, 17)
         Me.RadioButtonToneSet4.TabIndex = 7
         Me.RadioButtonToneSet4.Text = "[4]"
         Me.RadioButtonToneSet4.UseVisualStyleBackColor = True
@@ -267,9 +267,9 @@ Partial Class FormMain
         '
         Me.RadioButtonToneSetMain.AutoSize = True
         Me.RadioButtonToneSetMain.Checked = True
-        Me.RadioButtonToneSetMain.Location = New System.Drawing.Point(4, OPTION_TONE_SET4_NAME)
+        Me.RadioButtonToneSetMain.Location = New System.Drawing.Point(4, 25)
         Me.RadioButtonToneSetMain.Name = "RadioButtonToneSetMain"
-        Me.RadioButtonToneSetMain.Size = New System.Drawing.Size(55, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonToneSetMain.Size = New System.Drawing.Size(55, 17)
         Me.RadioButtonToneSetMain.TabIndex = 6
         Me.RadioButtonToneSetMain.TabStop = True
         Me.RadioButtonToneSetMain.Text = "Main"
@@ -279,21 +279,21 @@ Partial Class FormMain
         '
         Me.TextBoxToneSet3.Location = New System.Drawing.Point(43, 105)
         Me.TextBoxToneSet3.Name = "TextBoxToneSet3"
-        Me.TextBoxToneSet3.Size = New System.Drawing.Size(100, OPTION_TONE_SET2_GAIN)
+        Me.TextBoxToneSet3.Size = New System.Drawing.Size(100, 20)
         Me.TextBoxToneSet3.TabIndex = 5
         '
         'TextBoxToneSet2
         '
         Me.TextBoxToneSet2.Location = New System.Drawing.Point(43, 77)
         Me.TextBoxToneSet2.Name = "TextBoxToneSet2"
-        Me.TextBoxToneSet2.Size = New System.Drawing.Size(99, OPTION_TONE_SET2_GAIN)
+        Me.TextBoxToneSet2.Size = New System.Drawing.Size(99, 20)
         Me.TextBoxToneSet2.TabIndex = 4
         '
         'TextBoxToneSet1
         '
         Me.TextBoxToneSet1.Location = New System.Drawing.Point(43, 49)
         Me.TextBoxToneSet1.Name = "TextBoxToneSet1"
-        Me.TextBoxToneSet1.Size = New System.Drawing.Size(100, OPTION_TONE_SET2_GAIN)
+        Me.TextBoxToneSet1.Size = New System.Drawing.Size(100, 20)
         Me.TextBoxToneSet1.TabIndex = 3
         '
         'RadioButtonToneSet3
@@ -301,7 +301,7 @@ Partial Class FormMain
         Me.RadioButtonToneSet3.AutoSize = True
         Me.RadioButtonToneSet3.Location = New System.Drawing.Point(4, 106)
         Me.RadioButtonToneSet3.Name = "RadioButtonToneSet3"
-        Me.RadioButtonToneSet3.Size = New System.Drawing.Size(43, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonToneSet3.Size = New System.Drawing.Size(43, 17)
         Me.RadioButtonToneSet3.TabIndex = 2
         Me.RadioButtonToneSet3.Text = "[3]"
         Me.RadioButtonToneSet3.UseVisualStyleBackColor = True
@@ -311,7 +311,7 @@ Partial Class FormMain
         Me.RadioButtonToneSet2.AutoSize = True
         Me.RadioButtonToneSet2.Location = New System.Drawing.Point(4, 77)
         Me.RadioButtonToneSet2.Name = "RadioButtonToneSet2"
-        Me.RadioButtonToneSet2.Size = New System.Drawing.Size(43, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonToneSet2.Size = New System.Drawing.Size(43, 17)
         Me.RadioButtonToneSet2.TabIndex = 1
         Me.RadioButtonToneSet2.Text = "[2]"
         Me.RadioButtonToneSet2.UseVisualStyleBackColor = True
@@ -321,7 +321,7 @@ Partial Class FormMain
         Me.RadioButtonToneSet1.AutoSize = True
         Me.RadioButtonToneSet1.Location = New System.Drawing.Point(4, 50)
         Me.RadioButtonToneSet1.Name = "RadioButtonToneSet1"
-        Me.RadioButtonToneSet1.Size = New System.Drawing.Size(43, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonToneSet1.Size = New System.Drawing.Size(43, 17)
         Me.RadioButtonToneSet1.TabIndex = 0
         Me.RadioButtonToneSet1.Text = "[1]"
         Me.RadioButtonToneSet1.UseVisualStyleBackColor = True
@@ -332,17 +332,17 @@ Partial Class FormMain
         Me.Label7.Location = New System.Drawing.Point(104, 121)
         Me.Label7.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(OPTION_TONE_SET3_FREEQUENCY, OPTION_TONE_SET1_NAME)
-        Me.Label7.TabIndex = OPTION_TONE_SETMAIN_TYPE
+        Me.Label7.Size = New System.Drawing.Size(23, 13)
+        Me.Label7.TabIndex = 10
         Me.Label7.Text = "Hz"
         '
         'Label6
         '
         Me.Label6.AutoSize = True
-        Me.Label6.Location = New System.Drawing.Point(OPTION_TONE_SET4_FREEQUENCY, 145)
+        Me.Label6.Location = New System.Drawing.Point(27, 145)
         Me.Label6.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.Label6.Name = "Label6"
-        Me.Label6.Size = New System.Drawing.Size(74, OPTION_TONE_SET1_NAME)
+        Me.Label6.Size = New System.Drawing.Size(74, 13)
         Me.Label6.TabIndex = 9
         Me.Label6.Text = "Tone Gain"
         '
@@ -350,7 +350,7 @@ Partial Class FormMain
         '
         Me.TrackBarToneGain.BackColor = System.Drawing.SystemColors.WindowFrame
         Me.TrackBarToneGain.LargeChange = 1
-        Me.TrackBarToneGain.Location = New System.Drawing.Point(OPTION_TONE_SET4_FREEQUENCY, 164)
+        Me.TrackBarToneGain.Location = New System.Drawing.Point(27, 164)
         Me.TrackBarToneGain.Name = "TrackBarToneGain"
         Me.TrackBarToneGain.Size = New System.Drawing.Size(121, 45)
         Me.TrackBarToneGain.TabIndex = 8
@@ -360,7 +360,7 @@ Partial Class FormMain
         '
         Me.GroupBox4.Controls.Add(Me.RadioButtonKeyingSerial)
         Me.GroupBox4.Controls.Add(Me.RadioButtonKeyingButton)
-        Me.GroupBox4.Location = New System.Drawing.Point(374, OPTION_TONE_SET2_FREEQUENCY)
+        Me.GroupBox4.Location = New System.Drawing.Point(374, 19)
         Me.GroupBox4.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.GroupBox4.Name = "GroupBox4"
         Me.GroupBox4.Padding = New System.Windows.Forms.Padding(4, 3, 4, 3)
@@ -372,10 +372,10 @@ Partial Class FormMain
         'RadioButtonKeyingSerial
         '
         Me.RadioButtonKeyingSerial.AutoSize = True
-        Me.RadioButtonKeyingSerial.Location = New System.Drawing.Point(200, OPTION_TONE_SET3_GAIN)
+        Me.RadioButtonKeyingSerial.Location = New System.Drawing.Point(200, 24)
         Me.RadioButtonKeyingSerial.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.RadioButtonKeyingSerial.Name = "RadioButtonKeyingSerial"
-        Me.RadioButtonKeyingSerial.Size = New System.Drawing.Size(63, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonKeyingSerial.Size = New System.Drawing.Size(63, 17)
         Me.RadioButtonKeyingSerial.TabIndex = 1
         Me.RadioButtonKeyingSerial.Text = "Serial"
         Me.RadioButtonKeyingSerial.UseVisualStyleBackColor = True
@@ -384,10 +384,10 @@ Partial Class FormMain
         '
         Me.RadioButtonKeyingButton.AutoSize = True
         Me.RadioButtonKeyingButton.Checked = True
-        Me.RadioButtonKeyingButton.Location = New System.Drawing.Point(80, OPTION_TONE_SET3_GAIN)
+        Me.RadioButtonKeyingButton.Location = New System.Drawing.Point(80, 24)
         Me.RadioButtonKeyingButton.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.RadioButtonKeyingButton.Name = "RadioButtonKeyingButton"
-        Me.RadioButtonKeyingButton.Size = New System.Drawing.Size(70, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonKeyingButton.Size = New System.Drawing.Size(70, 17)
         Me.RadioButtonKeyingButton.TabIndex = 0
         Me.RadioButtonKeyingButton.TabStop = True
         Me.RadioButtonKeyingButton.Text = "Button"
@@ -409,32 +409,32 @@ Partial Class FormMain
         'Label4
         '
         Me.Label4.AutoSize = True
-        Me.Label4.Location = New System.Drawing.Point(OPTION_TONE_SET4_FREEQUENCY, 95)
+        Me.Label4.Location = New System.Drawing.Point(27, 95)
         Me.Label4.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.Label4.Name = "Label4"
-        Me.Label4.Size = New System.Drawing.Size(113, OPTION_TONE_SET1_NAME)
+        Me.Label4.Size = New System.Drawing.Size(113, 13)
         Me.Label4.TabIndex = 5
         Me.Label4.Text = "Tone Frequency"
         '
         'Label3
         '
         Me.Label3.AutoSize = True
-        Me.Label3.Location = New System.Drawing.Point(OPTION_TONE_SET4_FREEQUENCY, 48)
+        Me.Label3.Location = New System.Drawing.Point(27, 48)
         Me.Label3.Margin = New System.Windows.Forms.Padding(4, 0, 4, 0)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(76, OPTION_TONE_SET1_NAME)
+        Me.Label3.Size = New System.Drawing.Size(76, 13)
         Me.Label3.TabIndex = 4
         Me.Label3.Text = "Tone Type"
         '
         'NumericUpDownKeyFrequency
         '
-        Me.NumericUpDownKeyFrequency.Increment = New Decimal(New Integer() {OPTION_TONE_SETMAIN_TYPE, 0, 0, 0})
-        Me.NumericUpDownKeyFrequency.Location = New System.Drawing.Point(OPTION_TONE_SET4_GAIN, 116)
+        Me.NumericUpDownKeyFrequency.Increment = New Decimal(New Integer() {10, 0, 0, 0})
+        Me.NumericUpDownKeyFrequency.Location = New System.Drawing.Point(28, 116)
         Me.NumericUpDownKeyFrequency.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.NumericUpDownKeyFrequency.Maximum = New Decimal(New Integer() {10000, 0, 0, 0})
         Me.NumericUpDownKeyFrequency.Minimum = New Decimal(New Integer() {100, 0, 0, 0})
         Me.NumericUpDownKeyFrequency.Name = "NumericUpDownKeyFrequency"
-        Me.NumericUpDownKeyFrequency.Size = New System.Drawing.Size(75, OPTION_TONE_SET2_GAIN)
+        Me.NumericUpDownKeyFrequency.Size = New System.Drawing.Size(75, 20)
         Me.NumericUpDownKeyFrequency.TabIndex = 3
         Me.NumericUpDownKeyFrequency.TextAlign = System.Windows.Forms.HorizontalAlignment.Center
         Me.NumericUpDownKeyFrequency.Value = New Decimal(New Integer() {500, 0, 0, 0})
@@ -443,19 +443,19 @@ Partial Class FormMain
         '
         Me.ComboBoxKeyToneType.FormattingEnabled = True
         Me.ComboBoxKeyToneType.Items.AddRange(New Object() {"Sin（正弦波）", "Square（矩形波）", "Triangle（三角波）", "SawTooth（鋸波）", "White（ホワイトノイズ）", "Pink（ピンクノイズ）", "Sweep（スウィープ正弦波）"})
-        Me.ComboBoxKeyToneType.Location = New System.Drawing.Point(OPTION_TONE_SET4_FREEQUENCY, 64)
+        Me.ComboBoxKeyToneType.Location = New System.Drawing.Point(27, 64)
         Me.ComboBoxKeyToneType.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.ComboBoxKeyToneType.Name = "ComboBoxKeyToneType"
-        Me.ComboBoxKeyToneType.Size = New System.Drawing.Size(170, OPTION_TONE_SET3_NAME)
+        Me.ComboBoxKeyToneType.Size = New System.Drawing.Size(170, 21)
         Me.ComboBoxKeyToneType.TabIndex = 2
         '
         'RadioButtonKeyOff
         '
         Me.RadioButtonKeyOff.AutoSize = True
-        Me.RadioButtonKeyOff.Location = New System.Drawing.Point(92, OPTION_TONE_SET3_GAIN)
+        Me.RadioButtonKeyOff.Location = New System.Drawing.Point(92, 24)
         Me.RadioButtonKeyOff.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.RadioButtonKeyOff.Name = "RadioButtonKeyOff"
-        Me.RadioButtonKeyOff.Size = New System.Drawing.Size(45, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonKeyOff.Size = New System.Drawing.Size(45, 17)
         Me.RadioButtonKeyOff.TabIndex = 1
         Me.RadioButtonKeyOff.TabStop = True
         Me.RadioButtonKeyOff.Text = "Off"
@@ -464,10 +464,10 @@ Partial Class FormMain
         'RadioButtonKeyOn
         '
         Me.RadioButtonKeyOn.AutoSize = True
-        Me.RadioButtonKeyOn.Location = New System.Drawing.Point(OPTION_TONE_SET4_FREEQUENCY, OPTION_TONE_SET4_NAME)
+        Me.RadioButtonKeyOn.Location = New System.Drawing.Point(27, 25)
         Me.RadioButtonKeyOn.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.RadioButtonKeyOn.Name = "RadioButtonKeyOn"
-        Me.RadioButtonKeyOn.Size = New System.Drawing.Size(43, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonKeyOn.Size = New System.Drawing.Size(43, 17)
         Me.RadioButtonKeyOn.TabIndex = 0
         Me.RadioButtonKeyOn.TabStop = True
         Me.RadioButtonKeyOn.Text = "On"
@@ -479,7 +479,7 @@ Partial Class FormMain
         Me.GroupBox3.Controls.Add(Me.RadioButtonComDsr)
         Me.GroupBox3.Controls.Add(Me.RadioButtonComCts)
         Me.GroupBox3.Controls.Add(Me.ComboBoxKeyComPort)
-        Me.GroupBox3.Location = New System.Drawing.Point(364, OPTION_SUB_NAME)
+        Me.GroupBox3.Location = New System.Drawing.Point(364, 37)
         Me.GroupBox3.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.GroupBox3.Name = "GroupBox3"
         Me.GroupBox3.Padding = New System.Windows.Forms.Padding(4, 3, 4, 3)
@@ -510,8 +510,8 @@ Partial Class FormMain
         Me.RadioButtonSubName.AutoSize = True
         Me.RadioButtonSubName.Location = New System.Drawing.Point(136, 8)
         Me.RadioButtonSubName.Name = "RadioButtonSubName"
-        Me.RadioButtonSubName.Size = New System.Drawing.Size(102, OPTION_TONE_SET2_NAME)
-        Me.RadioButtonSubName.TabIndex = OPTION_TONE_SET1_NAME
+        Me.RadioButtonSubName.Size = New System.Drawing.Size(102, 17)
+        Me.RadioButtonSubName.TabIndex = 13
         Me.RadioButtonSubName.TabStop = True
         Me.RadioButtonSubName.Text = "Sub U.Name"
         Me.RadioButtonSubName.UseVisualStyleBackColor = True
@@ -519,10 +519,10 @@ Partial Class FormMain
         'RadioButtonUserName
         '
         Me.RadioButtonUserName.AutoSize = True
-        Me.RadioButtonUserName.Location = New System.Drawing.Point(136, OPTION_TONE_SET4_NAME)
+        Me.RadioButtonUserName.Location = New System.Drawing.Point(136, 25)
         Me.RadioButtonUserName.Name = "RadioButtonUserName"
-        Me.RadioButtonUserName.Size = New System.Drawing.Size(95, OPTION_TONE_SET2_NAME)
-        Me.RadioButtonUserName.TabIndex = OPTION_TONE_SETMAIN_GAIN
+        Me.RadioButtonUserName.Size = New System.Drawing.Size(95, 17)
+        Me.RadioButtonUserName.TabIndex = 12
         Me.RadioButtonUserName.TabStop = True
         Me.RadioButtonUserName.Text = "User Name"
         Me.RadioButtonUserName.UseVisualStyleBackColor = True
@@ -530,33 +530,33 @@ Partial Class FormMain
         'TextBoxSubName
         '
         Me.TextBoxSubName.Location = New System.Drawing.Point(238, 8)
-        Me.TextBoxSubName.MaxLength = OPTION_TONE_SET5_TYPE
+        Me.TextBoxSubName.MaxLength = 30
         Me.TextBoxSubName.Name = "TextBoxSubName"
-        Me.TextBoxSubName.Size = New System.Drawing.Size(69, OPTION_TONE_SET2_GAIN)
-        Me.TextBoxSubName.TabIndex = OPTION_TONE_SETMAIN_FREEQUENCY
+        Me.TextBoxSubName.Size = New System.Drawing.Size(69, 20)
+        Me.TextBoxSubName.TabIndex = 11
         '
         'TextBoxUserName
         '
         Me.TextBoxUserName.Location = New System.Drawing.Point(136, 43)
         Me.TextBoxUserName.MaxLength = 16
         Me.TextBoxUserName.Name = "TextBoxUserName"
-        Me.TextBoxUserName.Size = New System.Drawing.Size(171, OPTION_TONE_SET2_GAIN)
+        Me.TextBoxUserName.Size = New System.Drawing.Size(171, 20)
         Me.TextBoxUserName.TabIndex = 9
         '
         'Label8
         '
         Me.Label8.AutoSize = True
-        Me.Label8.Location = New System.Drawing.Point(5, OPTION_TONE_SET4_NAME)
+        Me.Label8.Location = New System.Drawing.Point(5, 25)
         Me.Label8.Name = "Label8"
-        Me.Label8.Size = New System.Drawing.Size(70, OPTION_TONE_SET1_NAME)
+        Me.Label8.Size = New System.Drawing.Size(70, 13)
         Me.Label8.TabIndex = 7
         Me.Label8.Text = "Com Port"
         '
         'ButtonGoDitDahChat
         '
-        Me.ButtonGoDitDahChat.Location = New System.Drawing.Point(313, OPTION_TONE_SET3_FREEQUENCY)
+        Me.ButtonGoDitDahChat.Location = New System.Drawing.Point(313, 23)
         Me.ButtonGoDitDahChat.Name = "ButtonGoDitDahChat"
-        Me.ButtonGoDitDahChat.Size = New System.Drawing.Size(66, OPTION_TONE_SET3_FREEQUENCY)
+        Me.ButtonGoDitDahChat.Size = New System.Drawing.Size(66, 23)
         Me.ButtonGoDitDahChat.TabIndex = 6
         Me.ButtonGoDitDahChat.Text = "Go Site"
         Me.ButtonGoDitDahChat.UseVisualStyleBackColor = True
@@ -566,7 +566,7 @@ Partial Class FormMain
         Me.CheckBoxKeyComPort2.AutoSize = True
         Me.CheckBoxKeyComPort2.Location = New System.Drawing.Point(8, 0)
         Me.CheckBoxKeyComPort2.Name = "CheckBoxKeyComPort2"
-        Me.CheckBoxKeyComPort2.Size = New System.Drawing.Size(OPTION_TONE_SET1_FREEQUENCY, OPTION_TONE_SET1_TYPE)
+        Me.CheckBoxKeyComPort2.Size = New System.Drawing.Size(15, 14)
         Me.CheckBoxKeyComPort2.TabIndex = 5
         Me.CheckBoxKeyComPort2.UseVisualStyleBackColor = True
         '
@@ -576,15 +576,15 @@ Partial Class FormMain
         Me.ComboBoxKeyComPort2.FormattingEnabled = True
         Me.ComboBoxKeyComPort2.Location = New System.Drawing.Point(7, 42)
         Me.ComboBoxKeyComPort2.Name = "ComboBoxKeyComPort2"
-        Me.ComboBoxKeyComPort2.Size = New System.Drawing.Size(116, OPTION_TONE_SET3_NAME)
+        Me.ComboBoxKeyComPort2.Size = New System.Drawing.Size(116, 21)
         Me.ComboBoxKeyComPort2.TabIndex = 4
         '
         'RadioButtonComDsr
         '
         Me.RadioButtonComDsr.AutoSize = True
-        Me.RadioButtonComDsr.Location = New System.Drawing.Point(254, OPTION_TONE_SET2_GAIN)
+        Me.RadioButtonComDsr.Location = New System.Drawing.Point(254, 20)
         Me.RadioButtonComDsr.Name = "RadioButtonComDsr"
-        Me.RadioButtonComDsr.Size = New System.Drawing.Size(52, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonComDsr.Size = New System.Drawing.Size(52, 17)
         Me.RadioButtonComDsr.TabIndex = 2
         Me.RadioButtonComDsr.TabStop = True
         Me.RadioButtonComDsr.Text = "DSR"
@@ -594,10 +594,10 @@ Partial Class FormMain
         '
         Me.RadioButtonComCts.AutoSize = True
         Me.RadioButtonComCts.Checked = True
-        Me.RadioButtonComCts.Location = New System.Drawing.Point(167, OPTION_TONE_SET3_NAME)
+        Me.RadioButtonComCts.Location = New System.Drawing.Point(167, 21)
         Me.RadioButtonComCts.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.RadioButtonComCts.Name = "RadioButtonComCts"
-        Me.RadioButtonComCts.Size = New System.Drawing.Size(53, OPTION_TONE_SET2_NAME)
+        Me.RadioButtonComCts.Size = New System.Drawing.Size(53, 17)
         Me.RadioButtonComCts.TabIndex = 1
         Me.RadioButtonComCts.TabStop = True
         Me.RadioButtonComCts.Text = "CTS"
@@ -606,10 +606,10 @@ Partial Class FormMain
         'ComboBoxKeyComPort
         '
         Me.ComboBoxKeyComPort.FormattingEnabled = True
-        Me.ComboBoxKeyComPort.Location = New System.Drawing.Point(16, OPTION_TONE_SET2_GAIN)
+        Me.ComboBoxKeyComPort.Location = New System.Drawing.Point(16, 20)
         Me.ComboBoxKeyComPort.Margin = New System.Windows.Forms.Padding(4, 3, 4, 3)
         Me.ComboBoxKeyComPort.Name = "ComboBoxKeyComPort"
-        Me.ComboBoxKeyComPort.Size = New System.Drawing.Size(116, OPTION_TONE_SET3_NAME)
+        Me.ComboBoxKeyComPort.Size = New System.Drawing.Size(116, 21)
         Me.ComboBoxKeyComPort.TabIndex = 0
         '
         'TimerKeyingComPort
@@ -621,33 +621,33 @@ Partial Class FormMain
         Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.EndXToolStripMenuItem, Me.HelpHToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
-        Me.MenuStrip1.Size = New System.Drawing.Size(779, OPTION_TONE_SET3_GAIN)
+        Me.MenuStrip1.Size = New System.Drawing.Size(779, 24)
         Me.MenuStrip1.TabIndex = 9
         Me.MenuStrip1.Text = "MenuStrip1"
         '
         'EndXToolStripMenuItem
         '
         Me.EndXToolStripMenuItem.Name = "EndXToolStripMenuItem"
-        Me.EndXToolStripMenuItem.Size = New System.Drawing.Size(54, OPTION_TONE_SET2_GAIN)
+        Me.EndXToolStripMenuItem.Size = New System.Drawing.Size(54, 20)
         Me.EndXToolStripMenuItem.Text = "End(&X)"
         '
         'HelpHToolStripMenuItem
         '
         Me.HelpHToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.OnlineManualMToolStripMenuItem, Me.Ton2OscillatorToolStripMenuItem})
         Me.HelpHToolStripMenuItem.Name = "HelpHToolStripMenuItem"
-        Me.HelpHToolStripMenuItem.Size = New System.Drawing.Size(61, OPTION_TONE_SET2_GAIN)
+        Me.HelpHToolStripMenuItem.Size = New System.Drawing.Size(61, 20)
         Me.HelpHToolStripMenuItem.Text = "Help(&H)"
         '
         'OnlineManualMToolStripMenuItem
         '
         Me.OnlineManualMToolStripMenuItem.Name = "OnlineManualMToolStripMenuItem"
-        Me.OnlineManualMToolStripMenuItem.Size = New System.Drawing.Size(204, OPTION_TONE_SET3_TYPE)
+        Me.OnlineManualMToolStripMenuItem.Size = New System.Drawing.Size(204, 22)
         Me.OnlineManualMToolStripMenuItem.Text = "Online Manual(&M)"
         '
         'Ton2OscillatorToolStripMenuItem
         '
         Me.Ton2OscillatorToolStripMenuItem.Name = "Ton2OscillatorToolStripMenuItem"
-        Me.Ton2OscillatorToolStripMenuItem.Size = New System.Drawing.Size(204, OPTION_TONE_SET3_TYPE)
+        Me.Ton2OscillatorToolStripMenuItem.Size = New System.Drawing.Size(204, 22)
         Me.Ton2OscillatorToolStripMenuItem.Text = "About Ton2 Oscillator(&A)"
         '
         'TimerFileSaved
@@ -664,7 +664,7 @@ Partial Class FormMain
         Me.GroupBox5.Location = New System.Drawing.Point(365, 175)
         Me.GroupBox5.Name = "GroupBox5"
         Me.GroupBox5.Size = New System.Drawing.Size(404, 89)
-        Me.GroupBox5.TabIndex = OPTION_TONE_SET1_NAME
+        Me.GroupBox5.TabIndex = 13
         Me.GroupBox5.TabStop = False
         Me.GroupBox5.Text = "Sound Recording"
         '
@@ -672,8 +672,8 @@ Partial Class FormMain
         '
         Me.ButtonOpenRecordedList.Location = New System.Drawing.Point(122, -1)
         Me.ButtonOpenRecordedList.Name = "ButtonOpenRecordedList"
-        Me.ButtonOpenRecordedList.Size = New System.Drawing.Size(82, OPTION_TONE_SET3_FREEQUENCY)
-        Me.ButtonOpenRecordedList.TabIndex = OPTION_TONE_SET2_GAIN
+        Me.ButtonOpenRecordedList.Size = New System.Drawing.Size(82, 23)
+        Me.ButtonOpenRecordedList.TabIndex = 20
         Me.ButtonOpenRecordedList.Text = "List"
         Me.ButtonOpenRecordedList.UseVisualStyleBackColor = True
         '
@@ -682,20 +682,20 @@ Partial Class FormMain
         Me.GroupBox7.Controls.Add(Me.RadioButtonSoundLoopbackMono)
         Me.GroupBox7.Controls.Add(Me.RadioButtonSoundLoopbackStereo)
         Me.GroupBox7.Controls.Add(Me.CheckBoxSoundLoopback)
-        Me.GroupBox7.Location = New System.Drawing.Point(246, OPTION_TONE_SET1_TYPE)
+        Me.GroupBox7.Location = New System.Drawing.Point(246, 14)
         Me.GroupBox7.Name = "GroupBox7"
         Me.GroupBox7.Size = New System.Drawing.Size(113, 66)
-        Me.GroupBox7.TabIndex = OPTION_TONE_SET2_FREEQUENCY
+        Me.GroupBox7.TabIndex = 19
         Me.GroupBox7.TabStop = False
         '
         'RadioButtonSoundLoopbackMono
         '
         Me.RadioButtonSoundLoopbackMono.AutoSize = True
         Me.RadioButtonSoundLoopbackMono.Checked = True
-        Me.RadioButtonSoundLoopbackMono.Location = New System.Drawing.Point(OPTION_TONE_SET3_FREEQUENCY, 38)
+        Me.RadioButtonSoundLoopbackMono.Location = New System.Drawing.Point(23, 38)
         Me.RadioButtonSoundLoopbackMono.Name = "RadioButtonSoundLoopbackMono"
-        Me.RadioButtonSoundLoopbackMono.Size = New System.Drawing.Size(60, OPTION_TONE_SET2_NAME)
-        Me.RadioButtonSoundLoopbackMono.TabIndex = OPTION_TONE_SET2_FREEQUENCY
+        Me.RadioButtonSoundLoopbackMono.Size = New System.Drawing.Size(60, 17)
+        Me.RadioButtonSoundLoopbackMono.TabIndex = 19
         Me.RadioButtonSoundLoopbackMono.TabStop = True
         Me.RadioButtonSoundLoopbackMono.Text = "Mono"
         Me.RadioButtonSoundLoopbackMono.UseVisualStyleBackColor = True
@@ -703,10 +703,10 @@ Partial Class FormMain
         'RadioButtonSoundLoopbackStereo
         '
         Me.RadioButtonSoundLoopbackStereo.AutoSize = True
-        Me.RadioButtonSoundLoopbackStereo.Location = New System.Drawing.Point(OPTION_TONE_SET3_FREEQUENCY, OPTION_TONE_SET2_FREEQUENCY)
+        Me.RadioButtonSoundLoopbackStereo.Location = New System.Drawing.Point(23, 19)
         Me.RadioButtonSoundLoopbackStereo.Name = "RadioButtonSoundLoopbackStereo"
-        Me.RadioButtonSoundLoopbackStereo.Size = New System.Drawing.Size(70, OPTION_TONE_SET2_NAME)
-        Me.RadioButtonSoundLoopbackStereo.TabIndex = OPTION_TONE_SET2_TYPE
+        Me.RadioButtonSoundLoopbackStereo.Size = New System.Drawing.Size(70, 17)
+        Me.RadioButtonSoundLoopbackStereo.TabIndex = 18
         Me.RadioButtonSoundLoopbackStereo.Text = "Stereo"
         Me.RadioButtonSoundLoopbackStereo.UseVisualStyleBackColor = True
         '
@@ -715,37 +715,37 @@ Partial Class FormMain
         Me.CheckBoxSoundLoopback.AutoSize = True
         Me.CheckBoxSoundLoopback.Location = New System.Drawing.Point(6, 1)
         Me.CheckBoxSoundLoopback.Name = "CheckBoxSoundLoopback"
-        Me.CheckBoxSoundLoopback.Size = New System.Drawing.Size(86, OPTION_TONE_SET2_NAME)
-        Me.CheckBoxSoundLoopback.TabIndex = OPTION_TONE_SET2_NAME
+        Me.CheckBoxSoundLoopback.Size = New System.Drawing.Size(86, 17)
+        Me.CheckBoxSoundLoopback.TabIndex = 17
         Me.CheckBoxSoundLoopback.Text = "Loopback"
         Me.CheckBoxSoundLoopback.UseVisualStyleBackColor = True
         '
         'ButtonSoundStop
         '
         Me.ButtonSoundStop.Enabled = False
-        Me.ButtonSoundStop.Location = New System.Drawing.Point(OPTION_TONE_SET3_NAME, 56)
+        Me.ButtonSoundStop.Location = New System.Drawing.Point(21, 56)
         Me.ButtonSoundStop.Name = "ButtonSoundStop"
-        Me.ButtonSoundStop.Size = New System.Drawing.Size(183, OPTION_TONE_SET4_NAME)
-        Me.ButtonSoundStop.TabIndex = OPTION_TONE_SET1_FREEQUENCY
+        Me.ButtonSoundStop.Size = New System.Drawing.Size(183, 25)
+        Me.ButtonSoundStop.TabIndex = 15
         Me.ButtonSoundStop.Text = "Stop"
         Me.ButtonSoundStop.UseVisualStyleBackColor = True
         '
         'ButtonSoundPlay
         '
         Me.ButtonSoundPlay.Enabled = False
-        Me.ButtonSoundPlay.Location = New System.Drawing.Point(122, OPTION_TONE_SET4_TYPE)
+        Me.ButtonSoundPlay.Location = New System.Drawing.Point(122, 26)
         Me.ButtonSoundPlay.Name = "ButtonSoundPlay"
-        Me.ButtonSoundPlay.Size = New System.Drawing.Size(82, OPTION_TONE_SET4_TYPE)
-        Me.ButtonSoundPlay.TabIndex = OPTION_TONE_SET1_TYPE
+        Me.ButtonSoundPlay.Size = New System.Drawing.Size(82, 26)
+        Me.ButtonSoundPlay.TabIndex = 14
         Me.ButtonSoundPlay.Text = "Play"
         Me.ButtonSoundPlay.UseVisualStyleBackColor = True
         '
         'ButtonSoundRecord
         '
-        Me.ButtonSoundRecord.Location = New System.Drawing.Point(OPTION_TONE_SET3_NAME, OPTION_TONE_SET4_TYPE)
+        Me.ButtonSoundRecord.Location = New System.Drawing.Point(21, 26)
         Me.ButtonSoundRecord.Name = "ButtonSoundRecord"
-        Me.ButtonSoundRecord.Size = New System.Drawing.Size(77, OPTION_TONE_SET4_TYPE)
-        Me.ButtonSoundRecord.TabIndex = OPTION_TONE_SET1_NAME
+        Me.ButtonSoundRecord.Size = New System.Drawing.Size(77, 26)
+        Me.ButtonSoundRecord.TabIndex = 13
         Me.ButtonSoundRecord.Text = "Rec"
         Me.ButtonSoundRecord.UseVisualStyleBackColor = True
         '
