@@ -28,7 +28,7 @@ Partial Public Class FormMain
         ' The file is read by position, not by key, so line N always fills slot N whatever name
         ' precedes its "=". Slot 0 is never used. A reordered or missing line shifts every later
         ' value.
-        Dim StrLine(38) As String
+        Dim StrLine(OPTIONS_MAX) As String
         Dim Index As Integer = 1
         For Each Strings In StrContents
             StrLine(Index) = Strings
@@ -39,15 +39,15 @@ Partial Public Class FormMain
             StrLine(Index) = Mid(StrLine(Index), CheckChar + 1)
             Select Case Index
                 'setting from the save file
-                Case 1
+                Case OPTION_SOUND_OUTPUT
                     StrOptionSoundOutput = StrLine(Index)
                     'view and chosen on listbox and combobox
                     ComboBoxOutputDevice.SelectedItem = StrOptionSoundOutput
-                Case 2
+                Case OPTION_SOUND_INPUT
                     StrOptionSoundInput = StrLine(Index)
                     'view and chosen on listbox and combobox
                     ComboBoxInputDevice.SelectedItem = StrOptionSoundInput
-                Case 3
+                Case OPTION_SOUND_MONITOR_ON
                     StrOptionSoundMonitorOn = StrLine(Index)
                     ' Values other than "0" or "1" leave the checkbox as it was. The same holds
                     ' for each Select Case on a stored flag below.
@@ -57,15 +57,15 @@ Partial Public Class FormMain
                         Case "1"
                             CheckBoxCrossSoundDevice.Checked = True
                     End Select
-                Case 4
+                Case OPTION_SOUND_OUTPUT_MONITOR
                     StrOptionSoundOutputMonitor = StrLine(Index)
                     'view and chosen on listbox and combobox
                     ComboBoxOutputDeviceJumper.SelectedItem = StrOptionSoundOutputMonitor
-                Case 5
+                Case OPTION_COM_PORT
                     StrOptionComPort = StrLine(Index)
                     'view and chosen on listbox and combobox
                     ComboBoxKeyComPort.SelectedItem = StrOptionComPort
-                Case 6
+                Case OPTION_CTS_OR_DSR
                     StrOptionCtsOrDsr = StrLine(Index)
                     Select Case StrOptionCtsOrDsr
                         Case "CTS"
@@ -73,7 +73,7 @@ Partial Public Class FormMain
                         Case "DSR"
                             RadioButtonComDsr.Checked = True
                     End Select
-                Case 7
+                Case OPTION_KEYING_TYPE
                     StrOptionKeyingType = StrLine(Index)
                     Select Case StrOptionKeyingType
                         Case "BUTTON"
@@ -81,7 +81,7 @@ Partial Public Class FormMain
                         Case "SERIAL"
                             RadioButtonKeyingSerial.Checked = True
                     End Select
-                Case 8
+                Case OPTION_SOUND_LOOPBACK
                     StrOptionSoundLoopback = StrLine(Index)
                     Select Case StrOptionSoundLoopback
                         Case "0"
@@ -89,7 +89,7 @@ Partial Public Class FormMain
                         Case "1"
                             CheckBoxSoundLoopback.Checked = True
                     End Select
-                Case 9
+                Case OPTION_SOUND_LOOPBACK_ST_OR_MONO
                     StrOptionSoundLoopbackStOrMono = StrLine(Index)
                     Select Case StrOptionSoundLoopbackStOrMono
                         Case "MONO"
@@ -97,61 +97,61 @@ Partial Public Class FormMain
                         Case "STEREO"
                             RadioButtonSoundLoopbackStereo.Checked = True
                     End Select
-                Case 10
+                Case OPTION_TONE_SETMAIN_TYPE
                     StrOptionToneTypeMain = StrLine(Index)
-                Case 11
+                Case OPTION_TONE_SETMAIN_FREEQUENCY
                     ' Convert.ToDecimal parses with the current culture and throws FormatException
                     ' on an empty or non-numeric value, for example when the line holds only
                     ' "TONE_SETMAIN_FREEQUENCY=".
                     StrOptionToneFreequencyMain = Convert.ToDecimal(StrLine(Index))
-                Case 12
+                Case OPTION_TONE_SETMAIN_GAIN
                     StrOptionToneGainMain = StrLine(Index)
-                Case 13
+                Case OPTION_TONE_SET1_NAME
                     StrOptionToneSet1Name = StrLine(Index)
                     TextBoxToneSet1.Text = StrOptionToneSet1Name
-                Case 14
+                Case OPTION_TONE_SET1_TYPE
                     StrOptionToneTypeSet1 = StrLine(Index)
-                Case 15
+                Case OPTION_TONE_SET1_FREEQUENCY
                     StrOptionToneFreequencySet1 = Convert.ToDecimal(StrLine(Index))
-                Case 16
+                Case OPTION_TONE_SET1_GAIN
                     StrOptionToneGainSet1 = StrLine(Index)
-                Case 17
+                Case OPTION_TONE_SET2_NAME
                     StrOptionToneSet2Name = StrLine(Index)
                     TextBoxToneSet2.Text = StrOptionToneSet2Name
-                Case 18
+                Case OPTION_TONE_SET2_TYPE
                     StrOptionToneTypeSet2 = StrLine(Index)
-                Case 19
+                Case OPTION_TONE_SET2_FREEQUENCY
                     StrOptionToneFreequencySet2 = Convert.ToDecimal(StrLine(Index))
-                Case 20
+                Case OPTION_TONE_SET2_GAIN
                     StrOptionToneGainSet2 = StrLine(Index)
-                Case 21
+                Case OPTION_TONE_SET3_NAME
                     StrOptionToneSet3Name = StrLine(Index)
                     TextBoxToneSet3.Text = StrOptionToneSet3Name
-                Case 22
+                Case OPTION_TONE_SET3_TYPE
                     StrOptionToneTypeSet3 = StrLine(Index)
-                Case 23
+                Case OPTION_TONE_SET3_FREEQUENCY
                     StrOptionToneFreequencySet3 = Convert.ToDecimal(StrLine(Index))
-                Case 24
+                Case OPTION_TONE_SET3_GAIN
                     StrOptionToneGainSet3 = StrLine(Index)
-                Case 25
+                Case OPTION_TONE_SET4_NAME
                     StrOptionToneSet4Name = StrLine(Index)
                     TextBoxToneSet4.Text = StrOptionToneSet4Name
-                Case 26
+                Case OPTION_TONE_SET4_TYPE
                     StrOptionToneTypeSet4 = StrLine(Index)
-                Case 27
+                Case OPTION_TONE_SET4_FREEQUENCY
                     StrOptionToneFreequencySet4 = Convert.ToDecimal(StrLine(Index))
-                Case 28
+                Case OPTION_TONE_SET4_GAIN
                     StrOptionToneGainSet4 = StrLine(Index)
-                Case 29
+                Case OPTION_TONE_SET5_NAME
                     StrOptionToneSet5Name = StrLine(Index)
                     TextBoxToneSet5.Text = StrOptionToneSet5Name
-                Case 30
+                Case OPTION_TONE_SET5_TYPE
                     StrOptionToneTypeSet5 = StrLine(Index)
-                Case 31
+                Case OPTION_TONE_SET5_FREEQUENCY
                     StrOptionToneFreequencySet5 = Convert.ToDecimal(StrLine(Index))
-                Case 32
+                Case OPTION_TONE_SET5_GAIN
                     StrOptionToneGainSet5 = StrLine(Index)
-                Case 33
+                Case OPTION_TONE_SET_MEMORY
                     ' This line depends on slots 10 to 32 having already been read, which holds
                     ' only because TONE_SET_MEMORY comes after all tone sets in the file. An
                     ' unknown value leaves the tone controls untouched.
@@ -193,7 +193,7 @@ Partial Public Class FormMain
                             NumericUpDownKeyFrequency.Value = StrOptionToneFreequencySet5
                             TrackBarToneGain.Value = StrOptionToneGainSet5
                     End Select
-                Case 34
+                Case OPTION_ENABLE_COM_PORT2
                     StrOptionEnableComPort2 = StrLine(Index)
                     Select Case StrOptionEnableComPort2
                         Case "0"
@@ -204,17 +204,17 @@ Partial Public Class FormMain
                             ' returns, so by then slot 35 has already selected the second port.
                             TimerCheckBoxKeyComPort2.Enabled = True
                     End Select
-                Case 35
+                Case OPTION_COM_PORT2
                     StrOptionComPort2 = StrLine(Index)
                     'view and chosen on listbox and combobox
                     ComboBoxKeyComPort2.SelectedItem = StrOptionComPort2
-                Case 36
+                Case OPTION_USER_NAME
                     StrOptionUserName = StrLine(Index)
                     TextBoxUserName.Text = StrOptionUserName
-                Case 37
+                Case OPTION_SUB_NAME
                     StrOptionSubName = StrLine(Index)
                     TextBoxSubName.Text = StrOptionSubName
-                Case 38
+                Case OPTION_SELECT_USER_NAME
                     StrOptionSelectUserName = StrLine(Index)
                     Select Case StrOptionSelectUserName
                         Case "USER"
@@ -227,7 +227,7 @@ Partial Public Class FormMain
             ' Without this stop, a 39th line would index past StrLine(38) and throw
             ' IndexOutOfRangeException. Extra lines are ignored. A shorter file leaves the
             ' remaining options at their previous values.
-            If Index = 39 Then
+            If Index = OPTIONS_MAX + 1 Then
                 Exit Sub
             End If
         Next
@@ -236,7 +236,7 @@ Partial Public Class FormMain
     Public Sub PlSaveOptions()
 
         '// SAVE AS TEXT FILE //
-        Dim ListItem(38) As String
+        Dim ListItem(OPTIONS_MAX) As String
         ' Slot 0 is unused, as in PlLoadOptions, so IndexList runs from 1 to 38.
         Dim IndexList As Integer
 
@@ -351,85 +351,85 @@ Partial Public Class FormMain
             MsgBox(ex.Message)
         End Try
         'save to the new file
-        For IndexList = 1 To 38
+        For IndexList = 1 To OPTIONS_MAX
             Select Case IndexList
-                Case 1
+                Case OPTION_SOUND_OUTPUT
                     ListItem(IndexList) = "SND_OUTPUT=" & StrOptionSoundOutput
-                Case 2
+                Case OPTION_SOUND_INPUT
                     ListItem(IndexList) = "SND_INPUT=" & StrOptionSoundInput
-                Case 3
+                Case OPTION_SOUND_MONITOR_ON
                     ListItem(IndexList) = "SND_MONITOR_ON=" & StrOptionSoundMonitorOn
-                Case 4
+                Case OPTION_SOUND_OUTPUT_MONITOR
                     ListItem(IndexList) = "SND_OUTPUT_MONITOR=" & StrOptionSoundOutputMonitor
-                Case 5
+                Case OPTION_COM_PORT
                     ListItem(IndexList) = "COM_PORT=" & StrOptionComPort
-                Case 6
+                Case OPTION_CTS_OR_DSR
                     ListItem(IndexList) = "CTS_OR_DSR=" & StrOptionCtsOrDsr
-                Case 7
+                Case OPTION_KEYING_TYPE
                     ListItem(IndexList) = "KEYING_TYPE=" & StrOptionKeyingType
-                Case 8
+                Case OPTION_SOUND_LOOPBACK
                     ListItem(IndexList) = "SND_LOOPBACK=" & StrOptionSoundLoopback
-                Case 9
+                Case OPTION_SOUND_LOOPBACK_ST_OR_MONO
                     ListItem(IndexList) = "SND_LOOPBACK_ST_OR_MONO=" & StrOptionSoundLoopbackStOrMono
-                Case 10
+                Case OPTION_TONE_SETMAIN_TYPE
                     ListItem(IndexList) = "TONE_SETMAIN_TYPE=" & StrOptionToneTypeMain
-                Case 11
+                Case OPTION_TONE_SETMAIN_FREEQUENCY
                     ' The Decimal is turned into text by string concatenation, and PlLoadOptions
                     ' reads it back with Convert.ToDecimal.
                     ListItem(IndexList) = "TONE_SETMAIN_FREEQUENCY=" & StrOptionToneFreequencyMain
-                Case 12
+                Case OPTION_TONE_SETMAIN_GAIN
                     ListItem(IndexList) = "TONE_SETMAIN_GAIN=" & StrOptionToneGainMain
-                Case 13
+                Case OPTION_TONE_SET1_NAME
                     ListItem(IndexList) = "TONE_SET1_NAME=" & StrOptionToneSet1Name
-                Case 14
+                Case OPTION_TONE_SET1_TYPE
                     ListItem(IndexList) = "TONE_SET1_TYPE=" & StrOptionToneTypeSet1
-                Case 15
+                Case OPTION_TONE_SET1_FREEQUENCY
                     ListItem(IndexList) = "TONE_SET1_FREEQUENCY=" & StrOptionToneFreequencySet1
-                Case 16
+                Case OPTION_TONE_SET1_GAIN
                     ListItem(IndexList) = "TONE_SET1_GAIN=" & StrOptionToneGainSet1
-                Case 17
+                Case OPTION_TONE_SET2_NAME
                     ListItem(IndexList) = "TONE_SET2_NAME=" & StrOptionToneSet2Name
-                Case 18
+                Case OPTION_TONE_SET2_TYPE
                     ListItem(IndexList) = "TONE_SET2_TYPE=" & StrOptionToneTypeSet2
-                Case 19
+                Case OPTION_TONE_SET2_FREEQUENCY
                     ListItem(IndexList) = "TONE_SET2_FREEQUENCY=" & StrOptionToneFreequencySet2
-                Case 20
+                Case OPTION_TONE_SET2_GAIN
                     ListItem(IndexList) = "TONE_SET2_GAIN=" & StrOptionToneGainSet2
-                Case 21
+                Case OPTION_TONE_SET3_NAME
                     ListItem(IndexList) = "TONE_SET3_NAME=" & StrOptionToneSet3Name
-                Case 22
+                Case OPTION_TONE_SET3_TYPE
                     ListItem(IndexList) = "TONE_SET3_TYPE=" & StrOptionToneTypeSet3
-                Case 23
+                Case OPTION_TONE_SET3_FREEQUENCY
                     ListItem(IndexList) = "TONE_SET3_FREEQUENCY=" & StrOptionToneFreequencySet3
-                Case 24
+                Case OPTION_TONE_SET3_GAIN
                     ListItem(IndexList) = "TONE_SET3_GAIN=" & StrOptionToneGainSet3
-                Case 25
+                Case OPTION_TONE_SET4_NAME
                     ListItem(IndexList) = "TONE_SET4_NAME=" & StrOptionToneSet4Name
-                Case 26
+                Case OPTION_TONE_SET4_TYPE
                     ListItem(IndexList) = "TONE_SET4_TYPE=" & StrOptionToneTypeSet4
-                Case 27
+                Case OPTION_TONE_SET4_FREEQUENCY
                     ListItem(IndexList) = "TONE_SET4_FREEQUENCY=" & StrOptionToneFreequencySet4
-                Case 28
+                Case OPTION_TONE_SET4_GAIN
                     ListItem(IndexList) = "TONE_SET4_GAIN=" & StrOptionToneGainSet4
-                Case 29
+                Case OPTION_TONE_SET5_NAME
                     ListItem(IndexList) = "TONE_SET5_NAME=" & StrOptionToneSet5Name
-                Case 30
+                Case OPTION_TONE_SET5_TYPE
                     ListItem(IndexList) = "TONE_SET5_TYPE=" & StrOptionToneTypeSet5
-                Case 31
+                Case OPTION_TONE_SET5_FREEQUENCY
                     ListItem(IndexList) = "TONE_SET5_FREEQUENCY=" & StrOptionToneFreequencySet5
-                Case 32
+                Case OPTION_TONE_SET5_GAIN
                     ListItem(IndexList) = "TONE_SET5_GAIN=" & StrOptionToneGainSet5
-                Case 33
+                Case OPTION_TONE_SET_MEMORY
                     ListItem(IndexList) = "TONE_SET_MEMORY=" & StrOptionToneSetMemory
-                Case 34
+                Case OPTION_ENABLE_COM_PORT2
                     ListItem(IndexList) = "ENABLE_COM_PORT2=" & StrOptionEnableComPort2
-                Case 35
+                Case OPTION_COM_PORT2
                     ListItem(IndexList) = "COM_PORT2=" & StrOptionComPort2
-                Case 36
+                Case OPTION_USER_NAME
                     ListItem(IndexList) = "USER_NAME=" & StrOptionUserName
-                Case 37
+                Case OPTION_SUB_NAME
                     ListItem(IndexList) = "SUB_NAME=" & StrOptionSubName
-                Case 38
+                Case OPTION_SELECT_USER_NAME
                     ListItem(IndexList) = "SELECT_NAME=" & StrOptionSelectUserName
             End Select
             Try
@@ -440,7 +440,7 @@ Partial Public Class FormMain
             End Try
 
             ' The saved notice is started once, after the last line has been handled.
-            If IndexList = 38 Then
+            If IndexList = OPTIONS_MAX Then
                 'show notification "options have been saved"
                 TimerFileSaved.Enabled = True
             End If
