@@ -200,14 +200,12 @@ Partial Public Class FormMain
         For Each portName In ports
             ComboBoxKeyComPort.Items.Add(portName)
         Next
-        Dim sp As Integer = ComboBoxKeyComPort.Items.Count
         Dim ports2 As String() = IO.Ports.SerialPort.GetPortNames()
         ComboBoxKeyComPort2.Items.Clear()
         Dim j As String
         For Each j In ports2
             ComboBoxKeyComPort2.Items.Add(j)
         Next
-        Dim sp2 As Integer = ComboBoxKeyComPort2.Items.Count
 
         'プレイバックデバイス名リストの作成
         Me.ComboBoxOutputDevice.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
@@ -217,7 +215,7 @@ Partial Public Class FormMain
         Me.ComboBoxOutputDevice.Items.Clear()
         If WaveOut.DeviceCount > 0 Then
             ' Index i here is the device number used later as DeviceNumber.
-            For i As Integer = 0 To CInt(WaveOut.DeviceCount - 1)
+            For i As Integer = 0 To WaveOut.DeviceCount - 1
                 Me.ComboBoxOutputDevice.Items.Add(WaveOut.GetCapabilities(i))
             Next
         End If
@@ -228,7 +226,7 @@ Partial Public Class FormMain
         Me.ComboBoxInputDevice.BeginUpdate()
         Me.ComboBoxInputDevice.Items.Clear()
         If WaveInEvent.DeviceCount > 0 Then
-            For i As Integer = 0 To CInt(WaveInEvent.DeviceCount - 1)
+            For i As Integer = 0 To WaveInEvent.DeviceCount - 1
                 Me.ComboBoxInputDevice.Items.Add(WaveInEvent.GetCapabilities(i))
             Next
         End If
@@ -241,7 +239,7 @@ Partial Public Class FormMain
         Me.ComboBoxOutputDeviceJumper.BeginUpdate()
         Me.ComboBoxOutputDeviceJumper.Items.Clear()
         If WaveOut.DeviceCount > 0 Then
-            For i As Integer = 0 To CInt(WaveOut.DeviceCount - 1)
+            For i As Integer = 0 To WaveOut.DeviceCount - 1
                 Me.ComboBoxOutputDeviceJumper.Items.Add(WaveOut.GetCapabilities(i))
             Next
         End If
@@ -332,9 +330,7 @@ Partial Public Class FormMain
         For index = 0 To e.BytesRecorded Step 2
             If index < e.BytesRecorded Then
                 ' The low byte comes first. For example, bytes 34h then 12h give 1234h.
-                sample = CShort((CShort(e.Buffer(index + 1)) << 8) Or e.Buffer(index + 0))
-
-                Dim sample32 As Integer = sample / 32768.0F
+                sample = (CShort(e.Buffer(index + 1)) << 8) Or e.Buffer(index)
                 ProcessSample(sample)
             ElseIf index = e.BytesRecorded Then
                 Exit For
