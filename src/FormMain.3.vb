@@ -134,12 +134,12 @@ Partial Public Class FormMain
         End If
     End Sub
     ''' <summary>
-    ''' The first run of this handler only sets _isRecording and tears nothing down. Later runs tear
-    ''' down only while ButtonKey.Enabled is True, which Key On sets in the same pass that builds
-    ''' waveOutTone, so a player left at Nothing is never stopped.
+    ''' The first run of this handler only sets _keyOffHandledOnce and tears nothing down. Later
+    ''' runs tear down only while ButtonKey.Enabled is True, which Key On sets in the same pass that
+    ''' builds waveOutTone, so a player left at Nothing is never stopped.
     ''' </summary>
     Private Sub RadioButtonKeyOff_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButtonKeyOff.CheckedChanged
-        If _isRecording = True And RadioButtonKeyOff.Checked = True And ButtonKey.Enabled = True Then
+        If _keyOffHandledOnce = True And RadioButtonKeyOff.Checked = True And ButtonKey.Enabled = True Then
             TimerKeyingComPort.Enabled = False
             If SerialPortKey.IsOpen = True Then
                 Try
@@ -170,8 +170,8 @@ Partial Public Class FormMain
                 waveOutToneMonitor.Dispose()
                 waveOutToneMonitor = Nothing
             End If
-        ElseIf _isRecording = False Then
-            _isRecording = True
+        ElseIf _keyOffHandledOnce = False Then
+            _keyOffHandledOnce = True
         End If
     End Sub
     ''' <summary>

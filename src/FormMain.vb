@@ -175,7 +175,7 @@ Partial Public Class FormMain
     Private StrRecordedDateTimeFileNamePath As String
     Private WebDriver As OpenQA.Selenium.IWebDriver
 
-    Private _isRecording As Boolean
+    Private _keyOffHandledOnce As Boolean
     Private _dialogShown As Boolean
     Private _isMonitoring As Boolean
     Private _formClosing As Boolean
